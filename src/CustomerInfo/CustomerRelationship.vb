@@ -132,7 +132,6 @@ Namespace CustomerInfo
             For Each oApplicationCode As IApplicationCode In oApplicationCodes
                 oSubcodes = TIMSS.API.CachedApplicationData.ApplicationDataCache.ApplicationSubCodes("CUS", "OPT_IN_INTEREST_AREA", oApplicationCode.Code)
                 lstOptInSubCodes = (From item As Object In oSubcodes _
-                                    Select CType(item, IApplicationSubcode) _
                          Where CStr(CType(item, IApplicationSubcode).Option2).Split(","c).Contains("OBNORA") _
                          Select CType(item, IApplicationSubcode)).ToList
                 If lstOptInSubCodes IsNot Nothing AndAlso lstOptInSubCodes.Count > 0 Then

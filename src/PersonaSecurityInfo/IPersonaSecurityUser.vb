@@ -52,6 +52,10 @@ Namespace PersonaSecurityInfo
 #End Region
     End Interface
 
+    Public Interface IPersonaSecurityUsers
+        Inherits TIMSS.API.PersonaSecurityInfo.IPersonaSecurityUsers
+    End Interface
+
 #End Region
 
 End Namespace

@@ -357,6 +357,26 @@ Namespace UserDefinedInfo
 
     End Interface
 
+    Public Interface IUserDefinedTacServiceCode
+        Inherits User.UserDefinedInfo.IUserDefinedTacServiceCode
+    End Interface
+
+    Public Interface IUserDefinedTacActivityCode
+        Inherits User.UserDefinedInfo.IUserDefinedTacActivityCode
+    End Interface
+
+    Public Interface IUserDefinedTacActivityCodes
+        Inherits User.UserDefinedInfo.IUserDefinedTacActivityCodes
+    End Interface
+
+    Public Interface IUserDefinedTacProjectTimeSlips
+        Inherits TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectTimeSlips
+    End Interface
+
+    Public Interface IUserDefinedTacProjectTypeRoles
+        Inherits TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectTypeRoles
+    End Interface
+
     Public Interface IUserDefinedTacServiceCodes
         Inherits User.UserDefinedInfo.IUserDefinedTacServiceCodes
 #Region "Functions"

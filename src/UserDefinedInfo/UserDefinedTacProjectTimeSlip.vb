@@ -218,12 +218,12 @@ Namespace UserDefinedInfo
         MyBase.PrivilegedInfo = value
       End Set
     End Property
-    Public Shadows ReadOnly Property MemberInfo() As CustomerInfo.ICustomer Implements IUserDefinedTacProjectTimeSlip.MemberInfo
+    Public Shadows ReadOnly Property MemberInfo() As TIMSS.API.CustomerInfo.ICustomer Implements IUserDefinedTacProjectTimeSlip.MemberInfo
       Get
-        Return CType(Getter("MemberInfo"), CustomerInfo.ICustomer)
+        Return CType(Getter("MemberInfo"), TIMSS.API.CustomerInfo.ICustomer)
       End Get
     End Property
-    Public Shadows ReadOnly Property SubsidiaryInfo() As CustomerInfo.ICustomer Implements IUserDefinedTacProjectTimeSlip.SubsidiaryInfo
+    Public Shadows ReadOnly Property SubsidiaryInfo() As TIMSS.API.CustomerInfo.ICustomer Implements IUserDefinedTacProjectTimeSlip.SubsidiaryInfo
       Get
         Return Getter("SubsidiaryInfo")
       End Get
@@ -241,9 +241,9 @@ Namespace UserDefinedInfo
         Return CType(Getter("ProjectInfo"), User.UserDefinedInfo.IUserDefinedTacProject)
       End Get
     End Property
-    Public Shadows ReadOnly Property OrderInfo() As OrderInfo.IOrderDetail Implements IUserDefinedTacProjectTimeSlip.OrderInfo
+    Public Shadows ReadOnly Property OrderInfo() As TIMSS.API.OrderInfo.IOrderDetail Implements IUserDefinedTacProjectTimeSlip.OrderInfo
       Get
-        Return CType(Getter("OrderInfo"), OrderInfo.IOrderDetail)
+        Return CType(Getter("OrderInfo"), TIMSS.API.OrderInfo.IOrderDetail)
       End Get
     End Property
     Public ReadOnly Property StaffList() As ICodeList Implements IUserDefinedTacProjectTimeSlip.StaffList
