@@ -142,10 +142,10 @@ Namespace OrderInfo
 
             ' Measured before the base call adds the product, so Details.Count reflects the order
             ' as it was. The PO suggestion applies only to a new order with a bill-to customer and
-            ' exactly one detail line at that point.
+            ' no detail line yet, that is, to its first product.
             blnIsFirstProduct = (Me.IsNewObjectFlag _
                                  AndAlso (Me.Details IsNot Nothing) _
-                                 AndAlso (Me.Details.Count = 1) _
+                                 AndAlso (Me.Details.Count = 0) _
                                  AndAlso (Me.BillToCustomer IsNot Nothing))
 
 

@@ -719,8 +719,8 @@ Namespace UserDefinedInfo
                     ' Excludes this project's own row, so saving an existing default project does
                     ' not find itself.
                     .QueryParameters.Add("USR_TAC_PROJECT", "PROJECT_ID", "PROJECT_ID", Me.ProjectId, ParameterDirection.Input, QueryOperatorType.NotEqual)
-                    .QueryParameters.Add("USR_TAC_PROJECT", "PROJECT_START_DATE", "PROJECT_START_DATE", Me.ProjectStartDate, ParameterDirection.Input, QueryOperatorType.GreaterThanOrEqual)
-                    .QueryParameters.Add("USR_TAC_PROJECT", "PROJECT_END_DATE", "PROJECT_END_DATE1", Functions.InvariantDateFormat(Me.ProjectStartDate), ParameterDirection.Input, QueryOperatorType.LessThanOrEqual)
+                    .QueryParameters.Add("USR_TAC_PROJECT", "PROJECT_START_DATE", "PROJECT_START_DATE", Me.ProjectStartDate, ParameterDirection.Input, QueryOperatorType.LessThanOrEqual)
+                    .QueryParameters.Add("USR_TAC_PROJECT", "PROJECT_END_DATE", "PROJECT_END_DATE1", Functions.InvariantDateFormat(Me.ProjectStartDate), ParameterDirection.Input, QueryOperatorType.GreaterThanOrEqual)
                     .QueryParameters.Add("USR_TAC_PROJECT", "PROJECT_END_DATE", "PROJECT_END_DATE2", Functions.InvariantDateFormat(Me.ProjectStartDate), ParameterDirection.Input, QueryOperatorType.IsNull)
                     .QueryParameters("PROJECT_END_DATE1").ParentheseOpen = True
                     .QueryParameters("PROJECT_END_DATE2").ConjunctionType = ConjunctionType.Or

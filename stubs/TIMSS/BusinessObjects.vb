@@ -343,12 +343,12 @@ Namespace TIMSS.API.Core
                 Next
                 requests.Add(insert)
             ElseIf _row.RowState = DataRowState.Modified Then
+                If _row.Table.Columns.Contains("MODOPER") Then _row("MODOPER") = [Global].Context.UserId
+                If _row.Table.Columns.Contains("MODDATE") Then _row("MODDATE") = [Global].ServerDateTime()
                 Dim update As New UpdateRequest(table.Name)
                 For Each c As DataColumn In _row.Table.Columns
                     If Not Equals(_row(c, DataRowVersion.Current), _row(c, DataRowVersion.Original)) Then update.AddValue(c.ColumnName, _row(c))
                 Next
-                If _row.Table.Columns.Contains("MODOPER") Then update.AddValue("MODOPER", [Global].Context.UserId)
-                If _row.Table.Columns.Contains("MODDATE") Then update.AddValue("MODDATE", [Global].ServerDateTime())
                 For Each k In table.Keys
                     update.AddKey(k, _row(k, DataRowVersion.Original))
                 Next
@@ -610,6 +610,7 @@ Namespace TIMSS.API.Core
             Dim bo = CType(entry, BusinessObject)
             If Not Items.Contains(bo) OrElse Not bo.CanDelete Then Return
             Items.Remove(bo)
+            ValidationIssues.RemoveFor(bo)
             If Not bo.IsNewObjectFlag Then Deleted.Add(bo)
             If bo.SourceRow.RowState <> DataRowState.Detached Then bo.SourceRow.Delete()
         End Sub

@@ -122,7 +122,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("ProjectStatusString")
             End Get
             Set(value As String)
-                Setter("ProjectStatusString", value)
+                ProjectStatus = New Code(value, "USR", "PROJECT_STATUS")
             End Set
         End Property
 
@@ -140,7 +140,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("ProjectBillingTypeString")
             End Get
             Set(value As String)
-                Setter("ProjectBillingTypeString", value)
+                ProjectBillingType = New Code(value, "USR", "PROJECT_BILLING_TYPE")
             End Set
         End Property
 
@@ -185,7 +185,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("StateCodeString")
             End Get
             Set(value As String)
-                Setter("StateCodeString", value)
+                StateCode = New Code(value, "USR", "STATE_CODE")
             End Set
         End Property
 
@@ -905,7 +905,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("LinkTypeString")
             End Get
             Set(value As String)
-                Setter("LinkTypeString", value)
+                LinkType = New Code(value, "USR", "PROJECT_LINK_TYPE")
             End Set
         End Property
 
@@ -1161,7 +1161,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("StatusString")
             End Get
             Set(value As String)
-                Setter("StatusString", value)
+                Status = New Code(value, "USR", "TIME_SLIP_STATUS")
             End Set
         End Property
 
@@ -1305,7 +1305,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("StateCodeString")
             End Get
             Set(value As String)
-                Setter("StateCodeString", value)
+                StateCode = New Code(value, "USR", "STATE_CODE")
             End Set
         End Property
 
@@ -1693,7 +1693,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("RoleCodeString")
             End Get
             Set(value As String)
-                Setter("RoleCodeString", value)
+                RoleCode = New Code(value, "USR", "PROJECT_ROLES")
             End Set
         End Property
 
@@ -2214,7 +2214,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("RoleCodeString")
             End Get
             Set(value As String)
-                Setter("RoleCodeString", value)
+                RoleCode = New Code(value, "USR", "PROJECT_ROLES")
             End Set
         End Property
 
@@ -2344,7 +2344,7 @@ Namespace TIMSS.API.User.UserDefinedInfo
                 Return Getter("POTypeString")
             End Get
             Set(value As String)
-                Setter("POTypeString", value)
+                POType = New Code(value, "USR", "PURCHASE_ORDER_TYPE")
             End Set
         End Property
 

@@ -68,6 +68,11 @@ Namespace TIMSS.API.Core.Validation
             _items.RemoveAll(Function(i) i.Key = key)
         End Sub
 
+        ''' <summary>Drops the issues of an object that left its collection.</summary>
+        Friend Sub RemoveFor(businessObject As IBusinessObject)
+            _items.RemoveAll(Function(i) i.BusinessObject Is businessObject)
+        End Sub
+
         Default Public ReadOnly Property Item(key As String) As IssueBase
             Get
                 Return _items.FirstOrDefault(Function(i) i.Key = key)
