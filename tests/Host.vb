@@ -12,7 +12,7 @@ Friend Module Host
     Private Const Seed As String = "
 INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR, OPTION_2, OPTION_3, ACTIVE_FLAG) VALUES
  ('USR', 'PROJECT_STATUS', 'PENDING_APPROVAL', 'Pending approval', NULL, 'N', 'Y'), ('USR', 'PROJECT_STATUS', 'ACTIVE', 'Active', NULL, 'N', 'Y'),
- ('USR', 'PROJECT_STATUS', 'CLOSED', 'Closed', NULL, 'Y', 'Y'), ('USR', 'PROJECT_STATUS', 'ARCHIVED', 'Archived', NULL, 'Y', 'N'),
+ ('USR', 'PROJECT_STATUS', 'CLOSED', 'Closed', NULL, 'Y', 'Y'), ('USR', 'PROJECT_STATUS', 'ONHOLD', 'On hold', NULL, 'Y', 'Y'), ('USR', 'PROJECT_STATUS', 'ARCHIVED', 'Archived', NULL, 'Y', 'N'),
  ('USR', 'TIME_SLIP_STATUS', 'PENDING', 'Pending', 'Y', NULL, 'Y'), ('USR', 'TIME_SLIP_STATUS', 'APPROVED', 'Approved', 'Y', NULL, 'Y'),
  ('USR', 'TIME_SLIP_STATUS', 'BILLED', 'Billed', 'N', NULL, 'Y'), ('USR', 'TIME_SLIP_STATUS', 'OLD', 'Old', 'Y', NULL, 'N'),
  ('USR', 'PROJECT_BILLING_TYPE', 'FIXED', 'Fixed', NULL, NULL, 'Y'), ('USR', 'PROJECT_BILLING_TYPE', 'HOURLY', 'Hourly', NULL, NULL, 'Y'),

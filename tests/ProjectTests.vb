@@ -35,7 +35,7 @@ Public Class ProjectTests
         project.ProjectCode = " P1 "
         project.ProjectDescription = " First  "
         project.ProjectType = "NOTYPE"
-        Assert.Null(project.ProjectType)
+        Assert.Equal("", project.ProjectType)
         Assert.Null(project.StaffUserList)
         project.ProjectType = " CONSULTING "
 
@@ -250,7 +250,7 @@ INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_ID, MEMBER_MASTER_C
         Assert.Equal("CLASS,REPORT", String.Join(",", activity.ActivityCodeList.Select(Function(e) e.Code)))
         Assert.Equal("Class", activity.ActivityCodeDesc)
         service.ServiceCode = "OLD"
-        Assert.Null(service.ServiceCode)
+        Assert.Equal("", service.ServiceCode)
         Assert.Equal("", service.ServiceCodeDesc)
     End Sub
 

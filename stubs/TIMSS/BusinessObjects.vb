@@ -229,7 +229,7 @@ Namespace TIMSS.API.Core
                 Case GetType(Integer) : Return If(isNull, 0, CInt(raw))
                 Case GetType(Long) : Return If(isNull, 0L, CLng(raw))
                 Case GetType(Decimal) : Return If(isNull, 0D, CDec(raw))
-                Case Else : Return If(isNull, Nothing, CStr(raw))
+                Case Else : Return If(isNull, "", CStr(raw))
             End Select
         End Function
 
