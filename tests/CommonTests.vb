@@ -1,0 +1,115 @@
+Imports TIMSS
+Imports TIMSS.SqlObjects
+
+Public Class CommonTests
+
+    Private Shared Function Codes(list As TIMSS.API.Core.ICodeList) As String
+        Return String.Join(",", list.Select(Function(e) e.Code & ":" & e.Description))
+    End Function
+
+    <Fact>
+    Public Sub AppParametersAreReadBySubsystemAndName()
+        Start()
+        Assert.Equal("MEMBERSHIP", OBNORACommon.GetAppParameterValue("USR", "USR_DEFAULT_PROJECT_TYPE"))
+        Assert.Equal("", OBNORACommon.GetAppParameterValue("CUS", "USR_DEFAULT_PROJECT_TYPE"))
+    End Sub
+
+    <Fact>
+    Public Sub StoredProceduresReturnTheirDataOrTheirError()
+        Start("INSERT INTO CUS_RELATIONSHIP (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, RELATED_MASTER_CUSTOMER_ID, RELATED_SUB_CUSTOMER_ID, RELATIONSHIP_TYPE, RELATIONSHIP_CODE, RECIPROCAL_CODE, ACTIVE_FLAG)
+ VALUES ('C200', 0, 'C201', 0, 'CORPORATE', 'PARENT', 'SUBSIDIARY', 'N');")
+        Dim errorMessage = ""
+        Assert.Null(OBNORACommon.ExecuteStoredProcedure("USR_NO_SUCH_SP", New StoredProcedureParameterItems(), errorMessage))
+        Assert.Contains("USR_NO_SUCH_SP", errorMessage)
+
+        Dim subsidiary = OBNORACommon.GetMemberAndSubsidiaryInfo("C300", 0)
+        Assert.Equal("C100 0 C300 0", $"{subsidiary.MemberMasterCustomerId} {subsidiary.MemberSubCustomerId} {subsidiary.SubsidiaryMasterCustomerId} {subsidiary.SubsidiarySubCustomerId}")
+        Dim member = OBNORACommon.GetMemberAndSubsidiaryInfo("C201", 0)
+        Assert.Equal("C201 0  0", $"{member.MemberMasterCustomerId} {member.MemberSubCustomerId} {member.SubsidiaryMasterCustomerId} {member.SubsidiarySubCustomerId}")
+        Assert.Null(OBNORACommon.GetMemberAndSubsidiaryInfo("", 0))
+        Assert.Null(OBNORACommon.GetMemberAndSubsidiaryInfo("C100", Integer.MinValue))
+    End Sub
+
+    <Fact>
+    Public Sub CodeListsHoldTheActiveCodes()
+        Start()
+        Assert.Equal("AUDIT:Audit,TRAIN:Training", Codes(OBNORACommon.GetServiceCodes()))
+        Assert.Equal("CLASS:Class,REPORT:Training report", Codes(OBNORACommon.GetActivityCodes("TRAIN")))
+        Assert.Equal("FIELD:Field work,REPORT:Report,CLASS:Class", Codes(OBNORACommon.GetActivityCodes()))
+        Assert.Equal("2|0", $"{OBNORACommon.GetActivityCodeCount("AUDIT")}|{OBNORACommon.GetActivityCodeCount("OLD")}")
+        Assert.Equal("Training report", OBNORACommon.GetActivityCodeDesc("REPORT", OBNORACommon.GetActivityCodes("TRAIN")))
+        Assert.Null(OBNORACommon.GetActivityCodeDesc("NOPE", OBNORACommon.GetActivityCodes("TRAIN")))
+        Assert.Equal("CONSULTING:CONSULTING,MEMBERSHIP:MEMBERSHIP", Codes(OBNORACommon.GetProjectTypes()))
+        Assert.Equal("00:00,25:25,50:50,75:75", Codes(OBNORACommon.GetMinutesList()))
+    End Sub
+
+    <Fact>
+    Public Sub TheStaffListHoldsActiveUsersWithAProjectRoleOnce()
+        Start()
+        Assert.Equal("ASMITH:Ann Smith,JDOE:John Doe", Codes(OBNORACommon.GetPersonaSecurityUserList()))
+    End Sub
+
+    <Fact>
+    Public Sub TheDefaultProjectIsTheMembersOpenOneWithTheLowestId()
+        Start("INSERT INTO USR_TAC_PROJECT (PROJECT_ID, MAIN_MASTER_CUSTOMER_ID, MAIN_SUB_CUSTOMER_ID, DEFAULT_PROJECT_FLAG, PROJECT_STATUS) VALUES
+ (7, 'C100', 0, 'Y', 'ACTIVE'), (5, 'C100', 0, 'Y', 'CLOSED'), (6, 'C100', 0, 'Y', 'ACTIVE'), (4, 'C100', 0, 'N', 'ACTIVE'), (3, 'C100', 1, 'Y', 'ACTIVE');")
+        Assert.Equal(6L, OBNORACommon.GetDefaultProject(Org, Unit, "C100", 0).ProjectId)
+        Assert.Null(OBNORACommon.GetDefaultProject(Org, Unit, "C200", 0))
+        Assert.Null(OBNORACommon.GetDefaultProject(Org, Unit, "", 0))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerLabelNames()
+        Start()
+        Assert.Equal("Acme Corp|", $"{OBNORACommon.GetCustomerLabelName("C100", 0)}|{OBNORACommon.GetCustomerLabelName("C100", 1)}")
+    End Sub
+
+    <Fact>
+    Public Sub DateRangesOverlapWhenTheyShareADay()
+        Assert.True(OBNORACommon.IsDateOverlap(#2026-01-01#, #2026-01-31#, #2026-01-31#, #2026-02-28#))
+        Assert.False(OBNORACommon.IsDateOverlap(#2026-01-01#, #2026-01-30#, #2026-01-31#, #2026-02-28#))
+        Assert.True(OBNORACommon.IsDateOverlap(#2026-01-10#, #2026-01-20#, #2026-01-01#, #2026-01-31#))
+        Assert.True(OBNORACommon.IsDateOverlap(#2026-01-01#, Date.MinValue, #2030-01-01#, #2030-01-31#))
+        Assert.False(OBNORACommon.IsDateOverlap(#2030-02-01#, Date.MinValue, #2030-01-01#, #2030-01-31#))
+    End Sub
+
+    <Fact>
+    Public Sub StatusListsAreTheQuotedActiveCodesOfTheirOption()
+        Start()
+        Assert.Equal("'CLOSED','ONHOLD'", OBNORACommon.GetProjectStatusCodeToBeExcluded())
+        Assert.Equal("'APPROVED','PENDING'", OBNORACommon.GetDefalutTimeSlipStatusForReview())
+    End Sub
+
+    <Fact>
+    Public Sub ProjectTypesOfAUsersSlipsLeaveOutExcludedProjects()
+        Start("INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_OWNER, PROJECT_TYPE, PROJECT_STATUS) VALUES
+ (1, 'JDOE', 'B', 'ACTIVE'), (2, 'JDOE', 'A', 'ACTIVE'), (3, 'jdoe', 'A', 'ACTIVE'), (4, 'JDOE', 'C', 'CLOSED'), (5, 'ASMITH', 'D', 'ACTIVE'), (6, 'O''NEIL', 'E', 'ACTIVE');")
+        Assert.Equal("A:A,B:B", Codes(OBNORACommon.GetProjectTypeCode("JDOE")))
+        Assert.Equal("E:E", Codes(OBNORACommon.GetProjectTypeCode("O'NEIL")))
+    End Sub
+
+    <Fact>
+    Public Sub SecurityCodesAreTheActiveCodesOfTheirType()
+        Start()
+        Assert.Equal({"TACADMIN"}, OBNORACommon.GetCurrentSecurityCodeList("USR", "TIME_ACCTG_SECURITY"))
+    End Sub
+
+    <Fact>
+    Public Sub ASubsidiaryIsJoinedByAnActiveCorporateParentRelationship()
+        Start()
+        Assert.True(OBNORACommon.IsSubsidiaryMasterCustomerIdExists("C100", 0, "C300", 0))
+        Assert.False(OBNORACommon.IsSubsidiaryMasterCustomerIdExists("C300", 0, "C100", 0))
+        Sql("UPDATE CUS_RELATIONSHIP SET ACTIVE_FLAG = 'N'")
+        Assert.False(OBNORACommon.IsSubsidiaryMasterCustomerIdExists("C100", 0, "C300", 0))
+    End Sub
+
+    <Fact>
+    Public Sub ActiveCodesAsATable()
+        Start()
+        Dim table = OBNORACommon.GetActiveAppCodeListAsTable("USR", "TIME_SLIP_STATUS")
+        Assert.Equal("Code,Description", String.Join(",", table.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName)))
+        Assert.Equal("APPROVED=Approved,BILLED=Billed,PENDING=Pending", String.Join(",", table.Rows.Cast(Of DataRow)().Select(Function(r) $"{r(0)}={r(1)}")))
+        Assert.Null(table.GetChanges())
+    End Sub
+
+End Class
