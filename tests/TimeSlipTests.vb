@@ -178,7 +178,7 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         Dim slip = NewSlip(slips)
         slip.BillHours = 1
         Assert.True(Save(slips))
-        Assert.Equal("7.75|7.75|JDOE", Rows("SELECT REPORTED_HOURS, BILLABLE_HOURS, STAFF_USER_ID FROM USR_TAC_PROJECT_TIME_SLIP"))
+        Assert.Equal("7.75|7.75|JDOE|2", Rows("SELECT REPORTED_HOURS, BILLABLE_HOURS, STAFF_USER_ID, CONCURRENCY_ID FROM USR_TAC_PROJECT_TIME_SLIP"))
 
         slip.BillHours = 1
         Assert.True(Save(slips))

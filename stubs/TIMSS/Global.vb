@@ -103,7 +103,7 @@ Namespace TIMSS
 
         ''' <summary>A number above the column's highest value and above every number handed out before.</summary>
         Public Function NextNumber(table As String, column As String) As Long
-            Dim t = HostDb.Query($"SELECT COALESCE(MAX({column}), 0) FROM {table}")
+            Dim t = HostDb.Query($"SELECT COALESCE(MAX(CAST({column} AS INTEGER)), 0) FROM {table}")
             Dim key = table & "." & column
             Dim last As Long = 0
             _handedOut.TryGetValue(key, last)
