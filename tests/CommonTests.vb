@@ -19,6 +19,10 @@ Public Class CommonTests
         Start("INSERT INTO CUS_RELATIONSHIP (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, RELATED_MASTER_CUSTOMER_ID, RELATED_SUB_CUSTOMER_ID, RELATIONSHIP_TYPE, RELATIONSHIP_CODE, RECIPROCAL_CODE, ACTIVE_FLAG)
  VALUES ('C200', 0, 'C201', 0, 'CORPORATE', 'PARENT', 'SUBSIDIARY', 'N');")
         Dim errorMessage = ""
+        Dim solicitation As New StoredProcedureParameterItems From {New StoredProcedureParameterItem("IP_MASTER_CUSTOMER_ID", "C100"), New StoredProcedureParameterItem("IP_SUB_CUSTOMER_ID", 0),
+            New StoredProcedureParameterItem("IP_ALLOW_EMPLOYEE_SOLICITATION_FLAG", "N"), New StoredProcedureParameterItem("IP_USER_ID", "ADMIN")}
+        Assert.Empty(OBNORACommon.ExecuteStoredProcedure("USR_UPDATE_ALLOW_EMPLOYEE_SOLICITATION_SP", solicitation, errorMessage).Tables)
+        Assert.Equal("", errorMessage)
         Assert.Null(OBNORACommon.ExecuteStoredProcedure("USR_NO_SUCH_SP", New StoredProcedureParameterItems(), errorMessage))
         Assert.Contains("USR_NO_SUCH_SP", errorMessage)
 

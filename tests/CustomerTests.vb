@@ -109,9 +109,12 @@ INSERT INTO CUS_OPT_IN (CUS_OPT_IN_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, OPTI
         Assert.False(Save(people))
         Assert.Contains("PONumberValidationIssues:", Issues(people))
         number.EndDate = Date.MinValue
+        number.PONumber = New String("1"c, 31)
+        Assert.False(Save(people))
+        Assert.Equal("PropertyIssue:PONumberMaxLength", Issues(people))
+        number.PONumber = "PO-1"
         Assert.True(Save(people))
         Assert.Equal("PO-1|2026-07-01 00:00:00|", Rows("SELECT PO_NUMBER, BEGIN_DATE, END_DATE FROM USR_PURCHASE_ORDER_NO WHERE PURCHASE_ORDER_NO_ID = 2"))
-        Assert.Equal("30|255", $"{CType(numbers.Schema("PONumber"), StringValuePropertyInfo).MaxLength}|{CType(numbers.Schema("Comments"), StringValuePropertyInfo).MaxLength}")
     End Sub
 
     ''' <summary>C200 has the current TAC purchase order PO-1, an ended one and one of another type.</summary>
@@ -149,16 +152,16 @@ INSERT INTO CUS_OPT_IN (CUS_OPT_IN_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, OPTI
     Public Sub SavingAnOrderRecordsANewPurchaseOrderNumber()
         Start(PurchaseOrders & $"INSERT INTO USR_PURCHASE_ORDER_NO (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, PO_NUMBER, PO_TYPE, BEGIN_DATE) VALUES ('C200', 0, 'PO-NEXT', 'TAC', '{Date.Today.AddDays(10):yyyy-MM-dd} 00:00:00');")
         Dim orders = CustomerTests.Orders()
-        For Each po In {"PO-1", "PO-NEW", "PO-NEXT"}
+        For Each po In {"PO-1", "PO-NEW", "PO-NEXT", "PO-OLD"}
             Dim order = NewOrder(orders)
             order.AddProduct(50)
             order.PONumber = po
         Next
         NewOrder(orders).AddProduct(60)
-        orders(3).PONumber = "BOOKS"
+        orders(4).PONumber = "BOOKS"
 
         Assert.True(Save(orders))
-        Assert.Equal($"PO-NEW|TAC|{Date.Today:yyyy-MM-dd} 00:00:00||ADMIN;PO-NEXT|TAC|{Date.Today:yyyy-MM-dd} 00:00:00|{Date.Today.AddDays(9):yyyy-MM-dd} 00:00:00|ADMIN",
+        Assert.Equal($"PO-NEW|TAC|{Date.Today:yyyy-MM-dd} 00:00:00||ADMIN;PO-NEXT|TAC|{Date.Today:yyyy-MM-dd} 00:00:00|{Date.Today.AddDays(9):yyyy-MM-dd} 00:00:00|ADMIN;PO-OLD|TAC|{Date.Today:yyyy-MM-dd} 00:00:00||ADMIN",
                      Rows("SELECT PO_NUMBER, PO_TYPE, BEGIN_DATE, END_DATE, ADDOPER FROM USR_PURCHASE_ORDER_NO WHERE ADDOPER IS NOT NULL ORDER BY 1"))
     End Sub
 

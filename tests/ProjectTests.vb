@@ -24,8 +24,8 @@ Public Class ProjectTests
 
     Private Const Project10 As String = "INSERT INTO USR_TAC_PROJECT (PROJECT_ID, PROJECT_CODE, PROJECT_TYPE, PROJECT_STATUS, PROJECT_OWNER, MAIN_MASTER_CUSTOMER_ID, MAIN_SUB_CUSTOMER_ID,
  DEFAULT_PROJECT_FLAG, PROJECT_START_DATE, PROJECT_END_DATE, BILL_MASTER_CUSTOMER_ID, BILL_SUB_CUSTOMER_ID, ATTENTION_MASTER_CUSTOMER_ID, ATTENTION_SUB_CUSTOMER_ID,
- BILL_ADDRESS_ID, PRODUCT_ID, PROJECT_BILLING_TYPE) VALUES (10, 'DEF', 'CONSULTING', 'ACTIVE', 'JDOE', 'C100', 0, 'Y', '2026-01-01 00:00:00', '2026-12-31 00:00:00',
- 'C100', 0, 'C200', 0, 7, 50, 'FIXED');"
+ BILL_ADDRESS_ID, PRODUCT_ID, PROJECT_BILLING_TYPE, FIXED_CAP_FLOOR_AMOUNT) VALUES (10, 'DEF', 'CONSULTING', 'ACTIVE', 'JDOE', 'C100', 0, 'Y', '2026-01-01 00:00:00',
+ '2026-12-31 00:00:00', 'C100', 0, 'C200', 0, 7, 50, 'FIXED', 500);"
 
     <Fact>
     Public Sub NewProjectGetsItsTypesServicesAndActivitiesAndSaves()
@@ -69,12 +69,14 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
 
     <Fact>
     Public Sub BillingTypeSetsTheFixedCapFloorAmountState()
-        Start(Project10)
-        Dim project = CType(Load(10)(0), UserDefinedTacProject)
-        Assert.True(project.Required("FixedCapFloorAmount"))
+        Start(Project10 & "UPDATE USR_TAC_PROJECT SET FIXED_CAP_FLOOR_AMOUNT = NULL;")
+        Dim projects = Load(10)
+        Dim project = CType(projects(0), UserDefinedTacProject)
+        Assert.False(Save(projects))
+        Assert.Equal("PropertyIssue:FixedCapFloorAmountRequired", Issues(projects))
 
         project.ProjectBillingType = New Code("HOURLY", "")
-        Assert.False(project.Required("FixedCapFloorAmount"))
+        Assert.True(Save(projects))
         Assert.True(project.ReadOnly("FixedCapFloorAmount"))
         project.FixedCapFloorAmount = 500
         project.ProjectBillingTypeString = "NOBILLING"
@@ -151,6 +153,7 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         Start(Project10 & "INSERT INTO CUS_DEMOGRAPHIC (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, DEMOGRAPHIC_CODE, DEMOGRAPHIC_SUBCODE, USER_D1, USER_D2, USER_N1) VALUES
  ('C100', 0, 'RMA', 'RMA', '2019-01-01 00:00:00', '2019-12-31 00:00:00', 10), ('C100', 0, 'RMA', 'RMA', '2020-01-01 00:00:00', NULL, 40);
 INSERT INTO USR_TAC_PROJECT_LINKED_PROJECT (PROJECT_ID, LINKED_PROJECT_ID, LINK_TYPE) VALUES (10, 20, 'RELATED');
+INSERT INTO USR_TAC_PROJECT_SERVICE (PROJECT_ID, SERVICE_CODE) VALUES (10, 'TRAIN');
 INSERT INTO USR_TAC_PROJECT_RATE_CODE (PROJECT_ID, PRODUCT_ID, RATE_STRUCTURE, RATE_CODE) VALUES (10, 60, 'LIST', 'STD');
 INSERT INTO USR_TAC_PROJECT_PRICING (PROJECT_ID, PRODUCT_ID, RATE_STRUCTURE, RATE_CODE, CURRENCY_CODE, PRICE_BEGIN_DATE, PRICE) VALUES (10, 60, 'LIST', 'STD', 'USD', '2026-01-01 00:00:00', 75);")
         Dim projects = Load(10)
@@ -160,9 +163,11 @@ INSERT INTO USR_TAC_PROJECT_PRICING (PROJECT_ID, PRODUCT_ID, RATE_STRUCTURE, RAT
         Dim copy = CType(projects.GetCopiedProject(), UserDefinedTacProject)
         Assert.Equal("COPY|Copy of DEF|CONSULTING|PENDING_APPROVAL|False|40|JDOE|C100|FIXED", $"{copy.ProjectCode}|{copy.ProjectDescription}|{copy.ProjectType}|{copy.ProjectStatusString}|{copy.DefaultProjectFlag}|{copy.RMAHours:0}|{copy.ProjectOwner}|{copy.BillMasterCustomerId}|{copy.ProjectBillingTypeString}")
         Assert.Equal(1, copy.UserDefinedTacProjectLinkedProjects.Count)
+        Assert.Equal("TRAIN", Codes(copy.UserDefinedTacProjectServices))
         Assert.Equal(2, copy.UserDefinedTacProjectRateCodes.Count)
         Assert.True(projects.CopyProject(source, "COPY2", "Second", #2027-01-01#, Date.MinValue, False, False, False, True))
-        Assert.Equal(3, CType(projects.GetCopiedProject(), UserDefinedTacProject).UserDefinedTacProjectRateCodes.Count)
+        Assert.Equal("AUDIT,TRAIN", Codes(CType(projects.GetCopiedProject(), UserDefinedTacProject).UserDefinedTacProjectServices))
+        Assert.Equal(1, CType(projects.GetCopiedProject(), UserDefinedTacProject).UserDefinedTacProjectRateCodes.Count)
         projects.RemoveProject()
         Assert.Equal(2, projects.Count)
         Assert.True(Save(projects))
@@ -237,6 +242,11 @@ INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_ID, MEMBER_MASTER_C
         Assert.Single(project.ListOfDeleteRequestForLinkedProjects)
         Assert.True(Save(projects))
         Assert.Equal("", Rows("SELECT * FROM USR_TAC_PROJECT_LINKED_PROJECT"))
+        link = CType(project.UserDefinedTacProjectLinkedProjects.AddNew(), UserDefinedTacProjectLinkedProject)
+        link.LinkedProjectId = 30
+        link.LinkTypeString = "CHILD"
+        Assert.True(Save(projects))
+        Assert.Equal("10|30;30|10", Rows("SELECT PROJECT_ID, LINKED_PROJECT_ID FROM USR_TAC_PROJECT_LINKED_PROJECT ORDER BY 1"))
     End Sub
 
     <Fact>

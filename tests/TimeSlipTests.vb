@@ -16,7 +16,7 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         Return Collection(Of UserDefinedTacProjectTimeSlips)("UserDefinedTacProjectTimeSlips")
     End Function
 
-    ''' <summary>A new slip of C100 on its default project, by JDOE, for AUDIT/FIELD, 7.75 hours on 1 March 2026.</summary>
+    ''' <summary>A new slip of C100 on its default project, by JDOE, for AUDIT/FIELD, 7.75 hours on 1 March 2026, with contact and description.</summary>
     Private Shared Function NewSlip(slips As UserDefinedTacProjectTimeSlips) As UserDefinedTacProjectTimeSlip
         Dim slip = CType(slips.AddNew(), UserDefinedTacProjectTimeSlip)
         slip.InitNewTimeSlip("C100", 0, "C300", 0, "ADMIN")
@@ -26,6 +26,8 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         slip.ReportHours = 7
         slip.ReportMinutes = "75"
         slip.TimeSlipDate = #2026-03-01#
+        slip.Contact = "Ann"
+        slip.Description = "Field work"
         Return slip
     End Function
 
@@ -106,9 +108,11 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         slip.ReportHours = 0
         slip.ReportMinutes = "00"
         slip.TimeSlipDate = #2027-01-01#
+        slip.Description = ""
         Assert.False(Save(slips))
-        Assert.Equal("ProjectTimeSlipValidationIssues:InvalidTimeSlipDate,ProjectTimeSlipValidationIssues:ReportedHoursAreZero", Issues(slips))
+        Assert.Equal("ProjectTimeSlipValidationIssues:InvalidTimeSlipDate,ProjectTimeSlipValidationIssues:ReportedHoursAreZero,PropertyIssue:DescriptionRequired", Issues(slips))
 
+        slip.Description = "Field work"
         slip.ReportHours = 25
         slip.TimeSlipDate = #2026-12-31#
         Assert.False(Save(slips))

@@ -60,8 +60,8 @@ Public Class OBNORACommon
                 oStoredProcRequest.InvocationParameters.Add(currParameter)
             Next
             Dim oQueryRes As SQLObjects.IQueryResult = App.Execute(New SqlObjects.QueryRequest(oStoredProcRequest, Nothing))
-            ' On a failed or table-less result, the first validation message goes to ErrorMessage
-            ' and Nothing is returned.
+            ' On a failed or table-less result that carries a message, the first message goes to
+            ' ErrorMessage and Nothing is returned.
             If (oQueryRes.Success = False OrElse oQueryRes.DataSet.Tables.Count = 0) AndAlso oQueryRes.ValidationMessages IsNot Nothing Then
                 ErrorMessage = oQueryRes.ValidationMessages(0)
             Else

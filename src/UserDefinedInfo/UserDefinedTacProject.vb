@@ -294,6 +294,8 @@ Namespace UserDefinedInfo
                 For Each oDeleteRequest As DeleteRequest In ListOfDeleteRequestForLinkedProjects
                     oRequestSet.Add(oDeleteRequest)
                 Next
+                ' Handed on once, so a later save does not run them again.
+                ListOfDeleteRequestForLinkedProjects.Clear()
             End If
 
             ' On an existing project, a changed owner or status is copied to every time slip of

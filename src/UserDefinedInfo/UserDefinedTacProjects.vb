@@ -331,6 +331,8 @@ Namespace UserDefinedInfo
             Dim activity As User.UserDefinedInfo.UserDefinedTacProjectActivity
 
             If oTargetProject.UserDefinedTacProjectServices IsNot Nothing AndAlso Not oSourceProject.UserDefinedTacProjectServices Is Nothing Then
+                ' The project type already gave the copy its services; the source's replace them.
+                oTargetProject.UserDefinedTacProjectServices.RemoveAll()
                 If oSourceProject.UserDefinedTacProjectServices.Count > 0 Then
                     For Each sourceProjservice As User.UserDefinedInfo.UserDefinedTacProjectService In oSourceProject.UserDefinedTacProjectServices
                         service = CType(oTargetProject.UserDefinedTacProjectServices.AddNew(), User.UserDefinedInfo.UserDefinedTacProjectService)
@@ -423,6 +425,8 @@ Namespace UserDefinedInfo
             Dim pricing As User.UserDefinedInfo.UserDefinedTacProjectPricing = Nothing
 
             If Not oTargetProject.UserDefinedTacProjectRateCodes Is Nothing AndAlso Not oSourceProject.UserDefinedTacProjectRateCodes Is Nothing Then
+                ' The product already gave the copy its rate codes; the source's replace them.
+                oTargetProject.UserDefinedTacProjectRateCodes.Clear()
                 If oSourceProject.UserDefinedTacProjectRateCodes.Count > 0 Then
                     For Each projRateCode As User.UserDefinedInfo.UserDefinedTacProjectRateCode In oSourceProject.UserDefinedTacProjectRateCodes
                         rateCode = CType(oTargetProject.UserDefinedTacProjectRateCodes.AddNew(), User.UserDefinedInfo.UserDefinedTacProjectRateCode)

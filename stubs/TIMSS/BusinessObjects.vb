@@ -313,8 +313,17 @@ Namespace TIMSS.API.Core
         Public Overridable Sub OnFillComplete()
         End Sub
 
-        ''' <summary>Validates the loaded child collections.</summary>
+        ''' <summary>Checks the properties marked required and the texts' schema MaxLength, then validates the loaded child collections.</summary>
         Public Overridable Sub Validate()
+            For Each name In _required.Keys
+                Dim col = ColumnOf(name)
+                Dim value = If(col Is Nothing, Getter(name), _row(col))
+                Dim empty = value Is Nothing OrElse IsDBNull(value) OrElse "".Equals(value) OrElse Date.MinValue.Equals(value)
+                PropertyIssue.Assert(_required(name) AndAlso empty, Me, name & "Required", $"{name} is required.")
+            Next
+            For Each info In If(TryCast(Schema, Core.Schema)?.All, {}).OfType(Of StringValuePropertyInfo)().Where(Function(i) i.MaxLength > 0)
+                PropertyIssue.Assert(Len(CStr(Getter(info.Name))) > info.MaxLength, Me, info.Name & "MaxLength", $"{info.Name} holds more than {info.MaxLength} characters.")
+            Next
             For Each child In Children
                 child.Validate()
             Next

@@ -43,7 +43,8 @@ Namespace TIMSS.SqlObjects
         Implements IQueryResult
         Public Property Success As Boolean Implements IQueryResult.Success
         Public Property DataSet As New DataSet() Implements IQueryResult.DataSet
-        Public Property ValidationMessages As New List(Of String) Implements IQueryResult.ValidationMessages
+        ''' <summary>Nothing until there is a message.</summary>
+        Public Property ValidationMessages As List(Of String) Implements IQueryResult.ValidationMessages
 
         ''' <summary>Runs the action; a failure becomes Success = False with its message.</summary>
         Friend Shared Function Run(action As Action(Of QueryResult)) As QueryResult
@@ -52,7 +53,7 @@ Namespace TIMSS.SqlObjects
                 action(result)
                 result.Success = True
             Catch ex As Exception
-                result.ValidationMessages.Add(ex.Message)
+                result.ValidationMessages = New List(Of String) From {ex.Message}
             End Try
             Return result
         End Function

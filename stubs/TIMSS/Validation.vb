@@ -46,6 +46,20 @@ Namespace TIMSS.API.Core.Validation
         End Property
     End Class
 
+    ''' <summary>A property marked required that is empty, or a text longer than its schema MaxLength.</summary>
+    Public Class PropertyIssue
+        Inherits IssueBase
+        Public Sub New(businessObject As IBusinessObject, issueType As String, message As String)
+            MyBase.New(businessObject, issueType)
+            Severity = IssueSeverityEnum.VeryHigh
+            Me.Message = message
+        End Sub
+
+        Friend Shared Sub Assert(expression As Boolean, businessObject As BusinessObject, issueType As String, message As String)
+            Base.ProductInfo.InvalidDateIssue.Assert(expression, businessObject, New PropertyIssue(businessObject, issueType, message))
+        End Sub
+    End Class
+
     Public Class IssuesCollection
         Implements IEnumerable(Of IssueBase)
         Private ReadOnly _items As New List(Of IssueBase)
