@@ -214,8 +214,8 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         slip.BilledOrderNumber = "O1"
         slip.BilledLineNumber = 2
 
-        Assert.Equal("(C100) - Acme Corp|(C300) - Acme East|Acme East|DEF|John Doe|50|John Doe",
-                     $"{slip.MemberMasterCustomerIdLabelName}|{slip.SubsidiaryMasterCustomerIdLabelName}|{slip.SubsidiaryName}|{slip.ProjectInfo.ProjectCode}|{slip.ProjectOwnerInfo.UserName}|{slip.OrderInfo.ProductId}|{slip.StaffUserName}")
+        Assert.Equal("(C100) - Acme Corp|(C300) - Acme East|Acme East|DEF|JDOE|50|John Doe",
+                     $"{slip.MemberMasterCustomerIdLabelName}|{slip.SubsidiaryMasterCustomerIdLabelName}|{slip.SubsidiaryName}|{slip.ProjectInfo.ProjectCode}|{slip.ProjectOwnerInfo.UserId}|{slip.OrderInfo.ProductId}|{slip.StaffUserName}")
         Assert.Equal("ASMITH,JDOE", String.Join(",", slip.StaffList.Select(Function(e) e.Code)))
         slip.SetSubsidiaryInfo("", 0)
         Assert.Equal("|", $"{slip.SubsidiaryMasterCustomerIdLabelName}|{slip.SubsidiaryName}")

@@ -100,9 +100,7 @@ Namespace TIMSS.API.User.ProductInfo
                                                 Optional ByVal IsRepeatingMeeting As Boolean = False) As Integer
             If SourceProduct Is Nothing Then Return -1
             Dim target = AddNew()
-            target.ParentProduct = ParentProductNew
             target.ProductCode = ProductCodeNew
-            target.LongName = FullProductNameNew
             target.ShortName = SourceProduct.ShortName
             target.SubsystemString = SourceProduct.SubsystemString
             target.ProductClassCodeString = If(String.IsNullOrEmpty(ProductClassCodeNew), SourceProduct.ProductClassCodeString, ProductClassCodeNew)

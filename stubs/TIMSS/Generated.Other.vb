@@ -174,7 +174,6 @@ Namespace TIMSS.API.CustomerInfo
 
     Public Interface ICustomerDemographic
         Inherits IBusinessObject
-        Property CusDemographicId As Long
         Property MasterCustomerId As String
         Property SubCustomerId As Integer
         Property DemographicCodeString As String
@@ -184,13 +183,8 @@ Namespace TIMSS.API.CustomerInfo
         Property UserN1 As Decimal
     End Interface
 
-    Public Interface ICustomerDemographics
-        Inherits IBusinessObjectCollection(Of ICustomerDemographic)
-    End Interface
-
     Public Interface ICustomerRelationship
         Inherits IBusinessObject
-        Property CusRelationshipId As Long
         Property MasterCustomerId As String
         Property SubCustomerId As Integer
         Property RelatedMasterCustomerId As String
@@ -205,10 +199,6 @@ Namespace TIMSS.API.CustomerInfo
         ReadOnly Property Customer As TIMSS.API.CustomerInfo.ICustomer
         ReadOnly Property RelatedCustomer As TIMSS.API.CustomerInfo.ICustomer
         ReadOnly Property CustomerRecordType As String
-    End Interface
-
-    Public Interface ICustomerRelationships
-        Inherits IBusinessObjectCollection(Of ICustomerRelationship)
     End Interface
 
     Public Interface ICustomerOptIn
@@ -276,14 +266,6 @@ Namespace TIMSS.API.User.CustomerInfo
         Inherits BusinessObjectCollection(Of TIMSS.API.CustomerInfo.Customer, TIMSS.API.CustomerInfo.ICustomer)
         Implements TIMSS.API.CustomerInfo.ICustomers
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
         End Sub
@@ -299,34 +281,9 @@ Namespace TIMSS.API.User.CustomerInfo
         Inherits BusinessObject
         Implements TIMSS.API.CustomerInfo.ICustomerDemographic
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
         End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
-        End Sub
-
-        <Column("CUS_DEMOGRAPHIC_ID")> Public Overridable Property CusDemographicId As Long Implements TIMSS.API.CustomerInfo.ICustomerDemographic.CusDemographicId
-            Get
-                Return Getter("CusDemographicId")
-            End Get
-            Set(value As Long)
-                Setter("CusDemographicId", value)
-            End Set
-        End Property
 
         <Column("MASTER_CUSTOMER_ID")> Public Overridable Property MasterCustomerId As String Implements TIMSS.API.CustomerInfo.ICustomerDemographic.MasterCustomerId
             Get
@@ -396,15 +353,6 @@ Namespace TIMSS.API.User.CustomerInfo
     <Serializable()>
     Public Class CustomerDemographics
         Inherits BusinessObjectCollection(Of CustomerDemographic, TIMSS.API.CustomerInfo.ICustomerDemographic)
-        Implements TIMSS.API.CustomerInfo.ICustomerDemographics
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -440,15 +388,6 @@ Namespace TIMSS.API.User.CustomerInfo
         Public Sub New(Schema As ISchema)
             MyBase.New(Schema)
         End Sub
-
-        <Column("CUS_RELATIONSHIP_ID")> Public Overridable Property CusRelationshipId As Long Implements TIMSS.API.CustomerInfo.ICustomerRelationship.CusRelationshipId
-            Get
-                Return Getter("CusRelationshipId")
-            End Get
-            Set(value As Long)
-                Setter("CusRelationshipId", value)
-            End Set
-        End Property
 
         <Column("MASTER_CUSTOMER_ID")> Public Overridable Property MasterCustomerId As String Implements TIMSS.API.CustomerInfo.ICustomerRelationship.MasterCustomerId
             Get
@@ -572,15 +511,6 @@ Namespace TIMSS.API.User.CustomerInfo
     <Serializable()>
     Public Class CustomerRelationships
         Inherits BusinessObjectCollection(Of CustomerRelationship, TIMSS.API.CustomerInfo.ICustomerRelationship)
-        Implements TIMSS.API.CustomerInfo.ICustomerRelationships
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -597,24 +527,8 @@ Namespace TIMSS.API.User.CustomerInfo
         Inherits BusinessObject
         Implements TIMSS.API.CustomerInfo.ICustomerOptIn
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("CUS_OPT_IN_ID")> Public Overridable Property CustomerOptInId As Long Implements TIMSS.API.CustomerInfo.ICustomerOptIn.CustomerOptInId
@@ -678,14 +592,6 @@ Namespace TIMSS.API.User.CustomerInfo
         Inherits BusinessObjectCollection(Of CustomerOptIn, TIMSS.API.CustomerInfo.ICustomerOptIn)
         Implements TIMSS.API.CustomerInfo.ICustomerOptIns
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
         End Sub
@@ -701,24 +607,8 @@ Namespace TIMSS.API.User.CustomerInfo
         Inherits BusinessObject
         Implements TIMSS.API.CustomerInfo.ICustomerAddressDetail
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("CUSTOMER_ADDRESS_ID")> Public Overridable Property CustomerAddressId As Long Implements TIMSS.API.CustomerInfo.ICustomerAddressDetail.CustomerAddressId
@@ -754,14 +644,6 @@ Namespace TIMSS.API.User.CustomerInfo
     Public Class CustomerAddressDetails
         Inherits BusinessObjectCollection(Of CustomerAddressDetail, TIMSS.API.CustomerInfo.ICustomerAddressDetail)
         Implements TIMSS.API.CustomerInfo.ICustomerAddressDetails
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -961,24 +843,8 @@ Namespace TIMSS.API.User.OrderInfo
         Inherits BusinessObject
         Implements TIMSS.API.OrderInfo.IOrderDetail
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("ORDER_NUMBER")> Public Overridable Property OrderNumber As String Implements TIMSS.API.OrderInfo.IOrderDetail.OrderNumber
@@ -1030,14 +896,6 @@ Namespace TIMSS.API.User.OrderInfo
         Inherits BusinessObjectCollection(Of OrderDetail, TIMSS.API.OrderInfo.IOrderDetail)
         Implements TIMSS.API.OrderInfo.IOrderDetails
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
         End Sub
@@ -1056,9 +914,7 @@ Namespace TIMSS.API.ProductInfo
         Inherits IBusinessObject
         Property ProductId As Long
         Property ProductCode As String
-        Property ParentProduct As String
         Property ShortName As String
-        Property LongName As String
         Property SubsystemString As String
         Property ProductClassCodeString As String
         ReadOnly Property RateCodes As TIMSS.API.User.ProductInfo.ProductRateCodes
@@ -1080,13 +936,8 @@ Namespace TIMSS.API.ProductInfo
         ReadOnly Property UserDefinedTacProductRateRoles As TIMSS.API.User.UserDefinedInfo.UserDefinedTacProductRateRoles
     End Interface
 
-    Public Interface IProductRateCodes
-        Inherits IBusinessObjectCollection(Of IProductRateCode)
-    End Interface
-
     Public Interface IProductPricing
         Inherits IBusinessObject
-        Property ProductPricingId As Long
         Property ProductId As Long
         Property RateStructureString As String
         Property RateCodeString As String
@@ -1094,10 +945,6 @@ Namespace TIMSS.API.ProductInfo
         Property PriceBeginDate As Date
         Property PriceEndDate As Date
         Property Price As Decimal
-    End Interface
-
-    Public Interface IProductPricings
-        Inherits IBusinessObjectCollection(Of IProductPricing)
     End Interface
 
     Public Interface IProductEducation
@@ -1123,20 +970,11 @@ Namespace TIMSS.API.ProductInfo
         ReadOnly Property EducationCEs As TIMSS.API.User.ProductInfo.ProductEducationCEs
     End Interface
 
-    Public Interface IProductEducations
-        Inherits IBusinessObjectCollection(Of IProductEducation)
-    End Interface
-
     Public Interface IProductEducationCE
         Inherits IBusinessObject
-        Property ProductEducationCEId As Long
         Property ProductId As Long
         Property CECreditTypeCode As String
         Property CECredits As Decimal
-    End Interface
-
-    Public Interface IProductEducationCEs
-        Inherits IBusinessObjectCollection(Of IProductEducationCE)
     End Interface
 
 End Namespace
@@ -1148,24 +986,8 @@ Namespace TIMSS.API.User.ProductInfo
         Inherits BusinessObject
         Implements TIMSS.API.ProductInfo.IProduct
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("PRODUCT_ID")> Public Overridable Property ProductId As Long Implements TIMSS.API.ProductInfo.IProduct.ProductId
@@ -1186,30 +1008,12 @@ Namespace TIMSS.API.User.ProductInfo
             End Set
         End Property
 
-        <Column("PARENT_PRODUCT")> Public Overridable Property ParentProduct As String Implements TIMSS.API.ProductInfo.IProduct.ParentProduct
-            Get
-                Return Getter("ParentProduct")
-            End Get
-            Set(value As String)
-                Setter("ParentProduct", value)
-            End Set
-        End Property
-
         <Column("SHORT_NAME")> Public Overridable Property ShortName As String Implements TIMSS.API.ProductInfo.IProduct.ShortName
             Get
                 Return Getter("ShortName")
             End Get
             Set(value As String)
                 Setter("ShortName", value)
-            End Set
-        End Property
-
-        <Column("LONG_NAME")> Public Overridable Property LongName As String Implements TIMSS.API.ProductInfo.IProduct.LongName
-            Get
-                Return Getter("LongName")
-            End Get
-            Set(value As String)
-                Setter("LongName", value)
             End Set
         End Property
 
@@ -1273,24 +1077,8 @@ Namespace TIMSS.API.User.ProductInfo
         Inherits BusinessObject
         Implements TIMSS.API.ProductInfo.IProductRateCode
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("PRODUCT_ID")> Public Overridable Property ProductId As Long Implements TIMSS.API.ProductInfo.IProductRateCode.ProductId
@@ -1346,15 +1134,6 @@ Namespace TIMSS.API.User.ProductInfo
     <Serializable()>
     Public Class ProductRateCodes
         Inherits BusinessObjectCollection(Of ProductRateCode, TIMSS.API.ProductInfo.IProductRateCode)
-        Implements TIMSS.API.ProductInfo.IProductRateCodes
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -1371,34 +1150,9 @@ Namespace TIMSS.API.User.ProductInfo
         Inherits BusinessObject
         Implements TIMSS.API.ProductInfo.IProductPricing
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
         End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
-        End Sub
-
-        <Column("PRODUCT_PRICING_ID")> Public Overridable Property ProductPricingId As Long Implements TIMSS.API.ProductInfo.IProductPricing.ProductPricingId
-            Get
-                Return Getter("ProductPricingId")
-            End Get
-            Set(value As Long)
-                Setter("ProductPricingId", value)
-            End Set
-        End Property
 
         <Column("PRODUCT_ID")> Public Overridable Property ProductId As Long Implements TIMSS.API.ProductInfo.IProductPricing.ProductId
             Get
@@ -1468,15 +1222,6 @@ Namespace TIMSS.API.User.ProductInfo
     <Serializable()>
     Public Class ProductPricings
         Inherits BusinessObjectCollection(Of ProductPricing, TIMSS.API.ProductInfo.IProductPricing)
-        Implements TIMSS.API.ProductInfo.IProductPricings
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -1493,24 +1238,8 @@ Namespace TIMSS.API.User.ProductInfo
         Inherits BusinessObject
         Implements TIMSS.API.ProductInfo.IProductEducation
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("PRODUCT_ID")> Public Overridable Property ProductId As Long Implements TIMSS.API.ProductInfo.IProductEducation.ProductId
@@ -1686,15 +1415,6 @@ Namespace TIMSS.API.User.ProductInfo
     <Serializable()>
     Public Class ProductEducations
         Inherits BusinessObjectCollection(Of ProductEducation, TIMSS.API.ProductInfo.IProductEducation)
-        Implements TIMSS.API.ProductInfo.IProductEducations
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -1711,34 +1431,9 @@ Namespace TIMSS.API.User.ProductInfo
         Inherits BusinessObject
         Implements TIMSS.API.ProductInfo.IProductEducationCE
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
         End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
-        End Sub
-
-        <Column("PRODUCT_EDUCATION_CE_ID")> Public Overridable Property ProductEducationCEId As Long Implements TIMSS.API.ProductInfo.IProductEducationCE.ProductEducationCEId
-            Get
-                Return Getter("ProductEducationCEId")
-            End Get
-            Set(value As Long)
-                Setter("ProductEducationCEId", value)
-            End Set
-        End Property
 
         <Column("PRODUCT_ID")> Public Overridable Property ProductId As Long Implements TIMSS.API.ProductInfo.IProductEducationCE.ProductId
             Get
@@ -1772,15 +1467,6 @@ Namespace TIMSS.API.User.ProductInfo
     <Serializable()>
     Public Class ProductEducationCEs
         Inherits BusinessObjectCollection(Of ProductEducationCE, TIMSS.API.ProductInfo.IProductEducationCE)
-        Implements TIMSS.API.ProductInfo.IProductEducationCEs
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -1799,8 +1485,6 @@ Namespace TIMSS.API.PersonaSecurityInfo
     Public Interface IPersonaSecurityUser
         Inherits IBusinessObject
         Property UserId As String
-        Property UserName As String
-        Property ActiveFlag As Boolean
         ReadOnly Property UserDefinedTacStaffProjectRoles As TIMSS.API.User.UserDefinedInfo.UserDefinedTacStaffProjectRoles
     End Interface
 
@@ -1851,24 +1535,6 @@ Namespace TIMSS.API.User.PersonaSecurityInfo
             End Get
             Set(value As String)
                 Setter("UserId", value)
-            End Set
-        End Property
-
-        <Column("USER_NAME")> Public Overridable Property UserName As String Implements TIMSS.API.PersonaSecurityInfo.IPersonaSecurityUser.UserName
-            Get
-                Return Getter("UserName")
-            End Get
-            Set(value As String)
-                Setter("UserName", value)
-            End Set
-        End Property
-
-        <Column("ACTIVE_FLAG")> Public Overridable Property ActiveFlag As Boolean Implements TIMSS.API.PersonaSecurityInfo.IPersonaSecurityUser.ActiveFlag
-            Get
-                Return Getter("ActiveFlag")
-            End Get
-            Set(value As Boolean)
-                Setter("ActiveFlag", value)
             End Set
         End Property
 
@@ -1932,14 +1598,6 @@ Namespace TIMSS.API.User.PersonaSecurityInfo
     <Serializable()>
     Public Class PersonaSecurityGroupMembers
         Inherits BusinessObjectCollection(Of TIMSS.API.Generated.PersonaSecurityInfo.PersonaSecurityGroupMember, TIMSS.API.PersonaSecurityInfo.IPersonaSecurityGroupMember)
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -2055,7 +1713,6 @@ Namespace TIMSS.API.ApplicationInfo
         Property Code As String
         Property Subcode As String
         Property Description As String
-        Property ActiveFlag As Boolean
         Property Option2 As String
     End Interface
 
@@ -2072,24 +1729,8 @@ Namespace TIMSS.API.User.ApplicationInfo
         Inherits BusinessObject
         Implements TIMSS.API.ApplicationInfo.IApplicationParameter
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("SUBSYSTEM")> Public Overridable Property Subsystem As String Implements TIMSS.API.ApplicationInfo.IApplicationParameter.Subsystem
@@ -2126,14 +1767,6 @@ Namespace TIMSS.API.User.ApplicationInfo
         Inherits BusinessObjectCollection(Of ApplicationParameter, TIMSS.API.ApplicationInfo.IApplicationParameter)
         Implements TIMSS.API.ApplicationInfo.IApplicationParameters
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
         End Sub
@@ -2149,24 +1782,8 @@ Namespace TIMSS.API.User.ApplicationInfo
         Inherits BusinessObject
         Implements TIMSS.API.ApplicationInfo.IApplicationCode
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("SUBSYSTEM")> Public Overridable Property Subsystem As String Implements TIMSS.API.ApplicationInfo.IApplicationCode.Subsystem
@@ -2239,14 +1856,6 @@ Namespace TIMSS.API.User.ApplicationInfo
         Inherits BusinessObjectCollection(Of ApplicationCode, TIMSS.API.ApplicationInfo.IApplicationCode)
         Implements TIMSS.API.ApplicationInfo.IApplicationCodes
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
         End Sub
@@ -2262,24 +1871,8 @@ Namespace TIMSS.API.User.ApplicationInfo
         Inherits BusinessObject
         Implements TIMSS.API.ApplicationInfo.IApplicationSubcode
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("SUBSYSTEM")> Public Overridable Property Subsystem As String Implements TIMSS.API.ApplicationInfo.IApplicationSubcode.Subsystem
@@ -2327,15 +1920,6 @@ Namespace TIMSS.API.User.ApplicationInfo
             End Set
         End Property
 
-        <Column("ACTIVE_FLAG")> Public Overridable Property ActiveFlag As Boolean Implements TIMSS.API.ApplicationInfo.IApplicationSubcode.ActiveFlag
-            Get
-                Return Getter("ActiveFlag")
-            End Get
-            Set(value As Boolean)
-                Setter("ActiveFlag", value)
-            End Set
-        End Property
-
         <Column("OPTION_2")> Public Overridable Property Option2 As String Implements TIMSS.API.ApplicationInfo.IApplicationSubcode.Option2
             Get
                 Return Getter("Option2")
@@ -2351,14 +1935,6 @@ Namespace TIMSS.API.User.ApplicationInfo
     Public Class ApplicationSubcodes
         Inherits BusinessObjectCollection(Of ApplicationSubcode, TIMSS.API.ApplicationInfo.IApplicationSubcode)
         Implements TIMSS.API.ApplicationInfo.IApplicationSubcodes
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -2448,14 +2024,6 @@ Namespace TIMSS.API.User.TranscriptInfo
         Inherits BusinessObjectCollection(Of TranscriptCourse, TIMSS.API.TranscriptInfo.ITranscriptCourse)
         Implements TIMSS.API.TranscriptInfo.ITranscriptCourses
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
         End Sub
@@ -2473,7 +2041,6 @@ Namespace TIMSS.API.WebInfo
     Public Interface IWebCustomerSegmentEmployeeRosterView
         Inherits IBusinessObject
         Property SegmentMasterCustomerId As String
-        Property SegmentSubCustomerId As Integer
         Property MasterCustomerId As String
         Property SubCustomerId As Integer
         Property LabelName As String
@@ -2514,15 +2081,6 @@ Namespace TIMSS.API.Generated.WebInfo
             End Get
             Set(value As String)
                 Setter("SegmentMasterCustomerId", value)
-            End Set
-        End Property
-
-        <Column("SEGMENT_SUB_CUSTOMER_ID")> Public Overridable Property SegmentSubCustomerId As Integer Implements TIMSS.API.WebInfo.IWebCustomerSegmentEmployeeRosterView.SegmentSubCustomerId
-            Get
-                Return Getter("SegmentSubCustomerId")
-            End Get
-            Set(value As Integer)
-                Setter("SegmentSubCustomerId", value)
             End Set
         End Property
 

@@ -407,10 +407,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         ReadOnly Property UserDefinedTacProjectActivities As UserDefinedTacProjectActivities
     End Interface
 
-    Public Interface IUserDefinedTacProjectServices
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectService)
-    End Interface
-
     <Serializable(), Table("USR_TAC_PROJECT_SERVICE", "PROJECT_ID,SERVICE_CODE")>
     Public Class UserDefinedTacProjectService
         Inherits BusinessObject
@@ -465,7 +461,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectServices
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectService, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectService)
-        Implements IUserDefinedTacProjectServices
 
         Public Sub New()
             MyBase.New()
@@ -490,10 +485,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Property ProjectId As Long
         Property ServiceCode As String
         Property ActivityCode As String
-    End Interface
-
-    Public Interface IUserDefinedTacProjectActivities
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectActivity)
     End Interface
 
     <Serializable(), Table("USR_TAC_PROJECT_ACTIVITY", "PROJECT_ID,SERVICE_CODE,ACTIVITY_CODE")>
@@ -553,7 +544,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectActivities
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectActivity, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectActivity)
-        Implements IUserDefinedTacProjectActivities
 
         Public Sub New()
             MyBase.New()
@@ -592,24 +582,8 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Inherits BusinessObject
         Implements IUserDefinedTacProjectRateCode
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("PROJECT_ID")> Public Overridable Property ProjectId As Long Implements IUserDefinedTacProjectRateCode.ProjectId
@@ -690,7 +664,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
 
     Public Interface IUserDefinedTacProjectPricing
         Inherits IBusinessObject
-        Property ProjectPricingId As Long
         Property ProjectId As Long
         Property ProductId As Long
         Property RateStructure As String
@@ -699,10 +672,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Property PriceBeginDate As Date
         Property PriceEndDate As Date
         Property Price As Decimal
-    End Interface
-
-    Public Interface IUserDefinedTacProjectPricingList
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectPricing)
     End Interface
 
     <Serializable(), Table("USR_TAC_PROJECT_PRICING", "PROJECT_PRICING_ID", True)>
@@ -729,15 +698,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Public Sub New(Schema As ISchema)
             MyBase.New(Schema)
         End Sub
-
-        <Column("PROJECT_PRICING_ID")> Public Overridable Property ProjectPricingId As Long Implements IUserDefinedTacProjectPricing.ProjectPricingId
-            Get
-                Return Getter("ProjectPricingId")
-            End Get
-            Set(value As Long)
-                Setter("ProjectPricingId", value)
-            End Set
-        End Property
 
         <Column("PROJECT_ID")> Public Overridable Property ProjectId As Long Implements IUserDefinedTacProjectPricing.ProjectId
             Get
@@ -816,7 +776,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectPricingList
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectPricing, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectPricing)
-        Implements IUserDefinedTacProjectPricingList
 
         Public Sub New()
             MyBase.New()
@@ -842,10 +801,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Property LinkedProjectId As Long
         Property LinkType As ICode
         Property LinkTypeString As String
-    End Interface
-
-    Public Interface IUserDefinedTacProjectLinkedProjects
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectLinkedProject)
     End Interface
 
     <Serializable(), Table("USR_TAC_PROJECT_LINKED_PROJECT", "PROJECT_ID,LINKED_PROJECT_ID,LINK_TYPE")>
@@ -914,7 +869,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectLinkedProjects
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectLinkedProject, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectLinkedProject)
-        Implements IUserDefinedTacProjectLinkedProjects
 
         Public Sub New()
             MyBase.New()
@@ -1468,10 +1422,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         ReadOnly Property UserDefinedTacProjectTypeActivities As UserDefinedTacProjectTypeActivities
     End Interface
 
-    Public Interface IUserDefinedTacProjectTypeServices
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectTypeService)
-    End Interface
-
     <Serializable(), Table("USR_TAC_PROJECT_TYPE_SERVICE", "PROJECT_TYPE_ID,SERVICE_CODE")>
     Public Class UserDefinedTacProjectTypeService
         Inherits BusinessObject
@@ -1526,15 +1476,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectTypeServices
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectTypeService, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectTypeService)
-        Implements IUserDefinedTacProjectTypeServices
-
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
 
         Public Sub New(Name As String, ParentObject As IBusinessObject)
             MyBase.New(Name, ParentObject)
@@ -1551,10 +1492,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Property ProjectTypeId As Long
         Property ServiceCode As String
         Property ActivityCode As String
-    End Interface
-
-    Public Interface IUserDefinedTacProjectTypeActivities
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectTypeActivity)
     End Interface
 
     <Serializable(), Table("USR_TAC_PROJECT_TYPE_ACTIVITY", "PROJECT_TYPE_ID,SERVICE_CODE,ACTIVITY_CODE")>
@@ -1614,7 +1551,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectTypeActivities
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectTypeActivity, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectTypeActivity)
-        Implements IUserDefinedTacProjectTypeActivities
 
         Public Sub New()
             MyBase.New()
@@ -1724,15 +1660,10 @@ Namespace TIMSS.API.User.UserDefinedInfo
 
     Public Interface IUserDefinedTacProjectTypeProduct
         Inherits IBusinessObject
-        Property ProjectTypeProductId As Long
         Property ProjectTypeId As Long
         Property ProductId As Long
         Property SubgroupMasterCustomerId As String
         Property SubgroupSubcustomerId As Integer
-    End Interface
-
-    Public Interface IUserDefinedTacProjectTypeProducts
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProjectTypeProduct)
     End Interface
 
     <Serializable(), Table("USR_TAC_PROJECT_TYPE_PRODUCT", "PROJECT_TYPE_PRODUCT_ID", True)>
@@ -1759,15 +1690,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Public Sub New(Schema As ISchema)
             MyBase.New(Schema)
         End Sub
-
-        <Column("PROJECT_TYPE_PRODUCT_ID")> Public Overridable Property ProjectTypeProductId As Long Implements IUserDefinedTacProjectTypeProduct.ProjectTypeProductId
-            Get
-                Return Getter("ProjectTypeProductId")
-            End Get
-            Set(value As Long)
-                Setter("ProjectTypeProductId", value)
-            End Set
-        End Property
 
         <Column("PROJECT_TYPE_ID")> Public Overridable Property ProjectTypeId As Long Implements IUserDefinedTacProjectTypeProduct.ProjectTypeId
             Get
@@ -1810,7 +1732,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProjectTypeProducts
         Inherits BusinessObjectCollection(Of UserDefinedTacProjectTypeProduct, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProjectTypeProduct)
-        Implements IUserDefinedTacProjectTypeProducts
 
         Public Sub New()
             MyBase.New()
@@ -2033,33 +1954,13 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Property AssignedFlag As Boolean
     End Interface
 
-    Public Interface IUserDefinedTacStaffProjectRoles
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacStaffProjectRole)
-    End Interface
-
     <Serializable(), Table("USR_TAC_STAFF_PROJECT_ROLE", "USER_ID,ROLE_CODE")>
     Public Class UserDefinedTacStaffProjectRole
         Inherits BusinessObject
         Implements IUserDefinedTacStaffProjectRole
 
-        Public Sub New()
-            MyBase.New()
-        End Sub
-
-        Public Sub New(info As SerializationInfo, context As StreamingContext)
-            MyBase.New(info, context)
-        End Sub
-
-        Public Sub New(Container As IBusinessObjectCollection)
-            MyBase.New(Container)
-        End Sub
-
         Public Sub New(Container As IBusinessObjectCollection, Row As DataRow)
             MyBase.New(Container, Row)
-        End Sub
-
-        Public Sub New(Schema As ISchema)
-            MyBase.New(Schema)
         End Sub
 
         <Column("USER_ID")> Public Overridable Property UserId As String Implements IUserDefinedTacStaffProjectRole.UserId
@@ -2094,7 +1995,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacStaffProjectRoles
         Inherits BusinessObjectCollection(Of UserDefinedTacStaffProjectRole, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacStaffProjectRole)
-        Implements IUserDefinedTacStaffProjectRoles
 
         Public Sub New()
             MyBase.New()
@@ -2116,7 +2016,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
 
     Public Interface IUserDefinedTacProductRateRole
         Inherits IBusinessObject
-        Property ProductRateRoleId As Long
         Property ProductId As Long
         Property RateStructure As String
         Property RateCode As String
@@ -2124,10 +2023,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Property RoleCode As ICode
         Property RoleCodeString As String
         Property ActivityCode As String
-    End Interface
-
-    Public Interface IUserDefinedTacProductRateRoles
-        Inherits IBusinessObjectCollection(Of IUserDefinedTacProductRateRole)
     End Interface
 
     <Serializable(), Table("USR_TAC_PRODUCT_RATE_ROLE", "PRODUCT_RATE_ROLE_ID", True)>
@@ -2154,15 +2049,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Public Sub New(Schema As ISchema)
             MyBase.New(Schema)
         End Sub
-
-        <Column("PRODUCT_RATE_ROLE_ID")> Public Overridable Property ProductRateRoleId As Long Implements IUserDefinedTacProductRateRole.ProductRateRoleId
-            Get
-                Return Getter("ProductRateRoleId")
-            End Get
-            Set(value As Long)
-                Setter("ProductRateRoleId", value)
-            End Set
-        End Property
 
         <Column("PRODUCT_ID")> Public Overridable Property ProductId As Long Implements IUserDefinedTacProductRateRole.ProductId
             Get
@@ -2232,7 +2118,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedTacProductRateRoles
         Inherits BusinessObjectCollection(Of UserDefinedTacProductRateRole, TIMSS.API.User.UserDefinedInfo.IUserDefinedTacProductRateRole)
-        Implements IUserDefinedTacProductRateRoles
 
         Public Sub New()
             MyBase.New()
@@ -2254,19 +2139,13 @@ Namespace TIMSS.API.User.UserDefinedInfo
 
     Public Interface IUserDefinedPurchaseOrderNumber
         Inherits IBusinessObject
-        Property PurchaseOrderNoId As Long
         Property MasterCustomerId As String
         Property SubCustomerId As Integer
         Property PONumber As String
-        Property POType As ICode
         Property POTypeString As String
         Property BeginDate As Date
         Property EndDate As Date
         Property Comments As String
-    End Interface
-
-    Public Interface IUserDefinedPurchaseOrderNumbers
-        Inherits IBusinessObjectCollection(Of IUserDefinedPurchaseOrderNumber)
     End Interface
 
     <Serializable(), Table("USR_PURCHASE_ORDER_NO", "PURCHASE_ORDER_NO_ID", True)>
@@ -2293,15 +2172,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
         Public Sub New(Schema As ISchema)
             MyBase.New(Schema)
         End Sub
-
-        <Column("PURCHASE_ORDER_NO_ID")> Public Overridable Property PurchaseOrderNoId As Long Implements IUserDefinedPurchaseOrderNumber.PurchaseOrderNoId
-            Get
-                Return Getter("PurchaseOrderNoId")
-            End Get
-            Set(value As Long)
-                Setter("PurchaseOrderNoId", value)
-            End Set
-        End Property
 
         <Column("MASTER_CUSTOMER_ID")> Public Overridable Property MasterCustomerId As String Implements IUserDefinedPurchaseOrderNumber.MasterCustomerId
             Get
@@ -2330,21 +2200,12 @@ Namespace TIMSS.API.User.UserDefinedInfo
             End Set
         End Property
 
-        <Column("PO_TYPE", "USR/PURCHASE_ORDER_TYPE")> Public Overridable Property POType As ICode Implements IUserDefinedPurchaseOrderNumber.POType
-            Get
-                Return Getter("POType")
-            End Get
-            Set(value As ICode)
-                Setter("POType", value)
-            End Set
-        End Property
-
         <Column("PO_TYPE")> Public Overridable Property POTypeString As String Implements IUserDefinedPurchaseOrderNumber.POTypeString
             Get
                 Return Getter("POTypeString")
             End Get
             Set(value As String)
-                POType = New Code(value, "USR", "PURCHASE_ORDER_TYPE")
+                Setter("POTypeString", value)
             End Set
         End Property
 
@@ -2380,7 +2241,6 @@ Namespace TIMSS.API.User.UserDefinedInfo
     <Serializable()>
     Public Class UserDefinedPurchaseOrderNumbers
         Inherits BusinessObjectCollection(Of UserDefinedPurchaseOrderNumber, TIMSS.API.User.UserDefinedInfo.IUserDefinedPurchaseOrderNumber)
-        Implements IUserDefinedPurchaseOrderNumbers
 
         Public Sub New()
             MyBase.New()
