@@ -29,7 +29,7 @@ Namespace TIMSS.API.Core
 
     <Serializable()>
     Public Class BusinessObject
-        Implements IBusinessObject, INotifyPropertyChanged
+        Implements IBusinessObject
 
         Private Shared _lastUniqueId As Integer
         Private _container As BusinessObjectCollection
@@ -42,8 +42,6 @@ Namespace TIMSS.API.Core
         Private ReadOnly _required As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly _readOnly As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly _issues As New IssuesCollection()
-
-        Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
         Public Sub New()
         End Sub
@@ -211,10 +209,8 @@ Namespace TIMSS.API.Core
             Else
                 If info.IsReadOnly.OnUpdate AndAlso Not IsNewObjectFlag Then Return
                 Dim stored = ToColumn(value, _row.Table.Columns(col).DataType)
-                If Equals(_row(col), stored) Then Return
-                _row(col) = stored
+                If Not Equals(_row(col), stored) Then _row(col) = stored
             End If
-            NotifyPropertyChanged(name)
         End Sub
 
         Private Shared Function FromColumn(raw As Object, info As PropertyInfo) As Object
@@ -300,8 +296,8 @@ Namespace TIMSS.API.Core
             If col IsNot Nothing Then _row(col) = DBNull.Value
         End Sub
 
+        ''' <summary>Tells the host's user interface of a change; no user interface listens here.</summary>
         Protected Sub NotifyPropertyChanged(name As String)
-            If Not DisableNotifyPropertyChange Then RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
         End Sub
 
         Public Overridable ReadOnly Property CanDelete As Boolean

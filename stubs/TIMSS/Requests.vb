@@ -22,7 +22,6 @@ Namespace TIMSS.SqlObjects
         GreaterThan
         GreaterThanEquals
         GreaterThanOrEqual
-        LessThan
         LessThanEquals
         LessThanOrEqual
         IsNull
@@ -249,7 +248,6 @@ Namespace TIMSS.SqlObjects
                 Case QueryOperatorType.NotEqual : Return "<>"
                 Case QueryOperatorType.GreaterThan : Return ">"
                 Case QueryOperatorType.GreaterThanEquals, QueryOperatorType.GreaterThanOrEqual : Return ">="
-                Case QueryOperatorType.LessThan : Return "<"
                 Case QueryOperatorType.LessThanEquals, QueryOperatorType.LessThanOrEqual : Return "<="
                 Case Else : Return "="
             End Select
