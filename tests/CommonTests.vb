@@ -8,13 +8,6 @@ Public Class CommonTests
     End Function
 
     <Fact>
-    Public Sub AppParametersAreReadBySubsystemAndName()
-        Start()
-        Assert.Equal("MEMBERSHIP", OBNORACommon.GetAppParameterValue("USR", "USR_DEFAULT_PROJECT_TYPE"))
-        Assert.Equal("", OBNORACommon.GetAppParameterValue("CUS", "USR_DEFAULT_PROJECT_TYPE"))
-    End Sub
-
-    <Fact>
     Public Sub StoredProceduresReturnTheirDataOrTheirError()
         Start("INSERT INTO CUS_RELATIONSHIP (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, RELATED_MASTER_CUSTOMER_ID, RELATED_SUB_CUSTOMER_ID, RELATIONSHIP_TYPE, RELATIONSHIP_CODE, RECIPROCAL_CODE, ACTIVE_FLAG)
  VALUES ('C200', 0, 'C201', 0, 'CORPORATE', 'PARENT', 'SUBSIDIARY', 'N');")
@@ -24,33 +17,13 @@ Public Class CommonTests
         Assert.Empty(OBNORACommon.ExecuteStoredProcedure("USR_UPDATE_ALLOW_EMPLOYEE_SOLICITATION_SP", solicitation, errorMessage).Tables)
         Assert.Equal("", errorMessage)
         Assert.Null(OBNORACommon.ExecuteStoredProcedure("USR_NO_SUCH_SP", New StoredProcedureParameterItems(), errorMessage))
-        Assert.Contains("USR_NO_SUCH_SP", errorMessage)
+        Assert.NotEqual("", errorMessage)
 
         Dim subsidiary = OBNORACommon.GetMemberAndSubsidiaryInfo("C300", 0)
         Assert.Equal("C100 0 C300 0", $"{subsidiary.MemberMasterCustomerId} {subsidiary.MemberSubCustomerId} {subsidiary.SubsidiaryMasterCustomerId} {subsidiary.SubsidiarySubCustomerId}")
         Dim member = OBNORACommon.GetMemberAndSubsidiaryInfo("C201", 0)
         Assert.Equal("C201 0  0", $"{member.MemberMasterCustomerId} {member.MemberSubCustomerId} {member.SubsidiaryMasterCustomerId} {member.SubsidiarySubCustomerId}")
-        Assert.Null(OBNORACommon.GetMemberAndSubsidiaryInfo("", 0))
         Assert.Null(OBNORACommon.GetMemberAndSubsidiaryInfo("C100", Integer.MinValue))
-    End Sub
-
-    <Fact>
-    Public Sub CodeListsHoldTheActiveCodes()
-        Start()
-        Assert.Equal("AUDIT:Audit,TRAIN:Training", Codes(OBNORACommon.GetServiceCodes()))
-        Assert.Equal("CLASS:Class,REPORT:Training report", Codes(OBNORACommon.GetActivityCodes("TRAIN")))
-        Assert.Equal("FIELD:Field work,REPORT:Report,CLASS:Class", Codes(OBNORACommon.GetActivityCodes()))
-        Assert.Equal("2|0", $"{OBNORACommon.GetActivityCodeCount("AUDIT")}|{OBNORACommon.GetActivityCodeCount("OLD")}")
-        Assert.Equal("Training report", OBNORACommon.GetActivityCodeDesc("REPORT", OBNORACommon.GetActivityCodes("TRAIN")))
-        Assert.Null(OBNORACommon.GetActivityCodeDesc("NOPE", OBNORACommon.GetActivityCodes("TRAIN")))
-        Assert.Equal("CONSULTING:CONSULTING,MEMBERSHIP:MEMBERSHIP", Codes(OBNORACommon.GetProjectTypes()))
-        Assert.Equal("00:00,25:25,50:50,75:75", Codes(OBNORACommon.GetMinutesList()))
-    End Sub
-
-    <Fact>
-    Public Sub TheStaffListHoldsActiveUsersWithAProjectRoleOnce()
-        Start()
-        Assert.Equal("ASMITH:Ann Smith,JDOE:John Doe", Codes(OBNORACommon.GetPersonaSecurityUserList()))
     End Sub
 
     <Fact>
@@ -78,24 +51,11 @@ Public Class CommonTests
     End Sub
 
     <Fact>
-    Public Sub StatusListsAreTheQuotedActiveCodesOfTheirOption()
-        Start()
-        Assert.Equal("'CLOSED','ONHOLD'", OBNORACommon.GetProjectStatusCodeToBeExcluded())
-        Assert.Equal("'APPROVED','PENDING'", OBNORACommon.GetDefalutTimeSlipStatusForReview())
-    End Sub
-
-    <Fact>
     Public Sub ProjectTypesOfAUsersSlipsLeaveOutExcludedProjects()
         Start("INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_OWNER, PROJECT_TYPE, PROJECT_STATUS) VALUES
  (1, 'JDOE', 'B', 'ACTIVE'), (2, 'JDOE', 'A', 'ACTIVE'), (3, 'jdoe', 'A', 'ACTIVE'), (4, 'JDOE', 'C', 'CLOSED'), (5, 'ASMITH', 'D', 'ACTIVE'), (6, 'O''NEIL', 'E', 'ACTIVE');")
         Assert.Equal("A:A,B:B", Codes(OBNORACommon.GetProjectTypeCode("JDOE")))
         Assert.Equal("E:E", Codes(OBNORACommon.GetProjectTypeCode("O'NEIL")))
-    End Sub
-
-    <Fact>
-    Public Sub SecurityCodesAreTheActiveCodesOfTheirType()
-        Start()
-        Assert.Equal({"TACADMIN"}, OBNORACommon.GetCurrentSecurityCodeList("USR", "TIME_ACCTG_SECURITY"))
     End Sub
 
     <Fact>

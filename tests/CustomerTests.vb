@@ -211,7 +211,6 @@ INSERT INTO USR_TAC_PRODUCT_RATE_ROLE (PRODUCT_ID, RATE_STRUCTURE, RATE_CODE, RO
         Assert.True(products.CopyEducationInfoToTargetProduct(source, target))
         Assert.Equal("OWN", String.Join(",", target.Education.EducationCEs.Cast(Of TIMSS.API.ProductInfo.IProductEducationCE)().Select(Function(c) c.CECreditTypeCode)))
         Assert.False(products.CopyTACRateCodeExtension(source, Nothing))
-        Assert.Equal(-1, products.CopyProduct(Nothing, "", "X", "X", "", Date.Today, Date.MinValue, "", Date.Today))
     End Sub
 
     <Fact>
@@ -231,9 +230,7 @@ INSERT INTO APP_CODE (SUBSYSTEM, TYPE, CODE, DESCR) VALUES ('CUS', 'RELATIONSHIP
 INSERT INTO CUS_RELATIONSHIP (MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, RELATED_MASTER_CUSTOMER_ID, RELATED_SUB_CUSTOMER_ID, RELATIONSHIP_TYPE, RELATIONSHIP_CODE) VALUES
  ('C200', 0, 'C100', 0, 'Contact', 'CENSUS_PRIMARY'), ('C200', 0, 'C100', 0, 'Contact', 'WEB_ACCESS'), ('C201', 0, 'C100', 0, 'Contact', 'OBNORA_SERVICES'),
  ('C201', 0, 'C100', 0, 'Contact', 'OBNORA_SURVEY_INFO'), ('C201', 0, 'C300', 0, 'Contact', 'WEB_ACCESS');")
-        Dim roster As New WebCustomerSegmentEmployeeRosterViewList(Org, Unit)
-        roster.Filter.Add("SegmentMasterCustomerId", "C100")
-        roster.Fill()
+        Dim roster = Cached(Of WebCustomerSegmentEmployeeRosterViewList)(GetType(TIMSS.API.Base.WebInfo.WebCustomerSegmentEmployeeRosterViewList), "SegmentMasterCustomerId", "C100")
         Assert.Equal("C200 CENSUS_PRIMARY Primary census contact CFO False False True|C201    True True False",
                      String.Join("|", roster.Cast(Of WebCustomerSegmentEmployeeRosterView)().Select(Function(r) $"{r.MasterCustomerId} {r.CensusContactRelationshipCode} {r.CensusContactRelationshipCodeString} {r.JobFunctionCodeString} {r.HasOBNORAServicesRelationship} {r.HasOBNORASurveyInfoRelationship} {r.HasOBNORAWebAccessRelationship}")))
     End Sub

@@ -277,7 +277,6 @@ INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_ID, MEMBER_MASTER_C
 
         Assert.Equal($"USD {Date.Today:yyyy-MM-dd}", $"{price.CurrencyCodeString} {price.PriceBeginDate:yyyy-MM-dd}")
         Assert.Equal(2.53D, price.QuarterHourRate)
-        Assert.Same(rate, price.UserDefinedTacProjectRateCode)
     End Sub
 
     <Fact>

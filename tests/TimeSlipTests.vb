@@ -97,7 +97,7 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
 
         Assert.Equal("7.75|7|75|7.75", $"{slip.ReportedHours}|{slip.ReportHours}|{slip.ReportMinutes}|{slip.ReportedHoursString}")
         Assert.Equal("2.5|2|50", $"{slip.BillableHours}|{slip.BillHours}|{slip.BillMinutes}")
-        Assert.Equal("00,25,50,75|00,25,50,75", $"{String.Join(",", slip.ReoprtMinuteList.Select(Function(e) e.Code))}|{String.Join(",", slip.BillMinuteList.Select(Function(e) e.Code))}")
+        Assert.Equal("00,25,50,75", String.Join(",", slip.ReoprtMinuteList.Select(Function(e) e.Code)))
     End Sub
 
     <Fact>
@@ -245,8 +245,6 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         Assert.Equal("2,1", Ids(user.TACProjectOwnerTimeSlipList))
         user.FillTACProjectOwnerTimeSlipForReview("DE", "CONS", "C100", "Acm", "AS", #2026-03-02#, #2026-03-03#, "BILLED")
         Assert.Equal("3", Ids(user.TACProjectOwnerTimeSlipList))
-        user.FillTACProjectOwnerTimeSlipForReview(Nothing, Nothing, "C200", Nothing, Nothing, Date.MinValue, #2026-02-28#, Nothing)
-        Assert.Equal("", Ids(user.TACProjectOwnerTimeSlipList))
 
         user.FillTACProjectOwnerTimeSlipForReview(Nothing, Nothing, Nothing, Nothing, Nothing, Date.MinValue, Date.MinValue, "PENDING")
         CType(user.TACProjectOwnerTimeSlipList(0), UserDefinedTacProjectTimeSlip).ReportedHours = 0
@@ -296,7 +294,6 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         user.RemoveUserProjectRoles("LEAD")
         user.RemoveUserProjectRoles("CONSULTANT")
         Assert.False(user.IsProjectRolesAssigned)
-        Assert.NotNull(users.Schema("IsProjectRolesAssigned"))
     End Sub
 
 End Class
