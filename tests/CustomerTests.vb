@@ -70,7 +70,7 @@ INSERT INTO CUS_OPT_IN (CUS_OPT_IN_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, OPTI
         Dim employment = person.Relationships.AddNew()
         employment.RelatedMasterCustomerId = "C100"
         employment.RelationshipTypeString = "EMPLOYMENT"
-        employment.RelationshipCodeString = "Employee"
+        employment.RelationshipCodeString = "EMPLOYEE"
         employment.ReciprocalCodeString = "EMPLOYER"
         employment.PrimaryEmployerFlag = True
         employment.BeginDate = #2024-01-01#
@@ -83,7 +83,7 @@ INSERT INTO CUS_OPT_IN (CUS_OPT_IN_ID, MASTER_CUSTOMER_ID, SUB_CUSTOMER_ID, OPTI
         person = CType(people(0), Customer)
         Dim contact = person.Relationships.AddNew()
         contact.RelatedMasterCustomerId = "C100"
-        contact.RelationshipTypeString = "Contact"
+        contact.RelationshipTypeString = "CONTACT"
         contact.RelationshipCodeString = "WEB_ACCESS"
         contact.ReciprocalCodeString = "EMPLOYER"
         contact.BeginDate = #2024-01-01#
@@ -221,6 +221,8 @@ INSERT INTO USR_TAC_PRODUCT_RATE_ROLE (PRODUCT_ID, RATE_STRUCTURE, RATE_CODE, RO
         Sql("UPDATE TRANSCRIPT_COURSE SET DESCRIPTION = 'Changed' WHERE COURSE_CODE = 'TAC-SVC'")
         Assert.True(CType(courses(0), TranscriptCourse).UpdateLinkedProductWebText("DESCR"))
         Assert.Equal("50|DESCR|Changed|ADMIN|ADMIN", Rows("SELECT PRODUCT_ID, TEXT_TYPE_CODE, WEB_TEXT, ADDOPER, MODOPER FROM PRODUCT_WEB_TEXT"))
+        Sql("DROP TABLE PRODUCT_WEB_TEXT")
+        Assert.False(CType(courses(0), TranscriptCourse).UpdateLinkedProductWebText("DESCR"))
     End Sub
 
     <Fact>

@@ -238,6 +238,7 @@ INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_ID, MEMBER_MASTER_C
         Assert.True(Save(projects))
         Assert.Equal("10|30|CHILD|1;30|10|CHILD|2", Rows("SELECT PROJECT_ID, LINKED_PROJECT_ID, LINK_TYPE, CONCURRENCY_ID FROM USR_TAC_PROJECT_LINKED_PROJECT ORDER BY 1"))
 
+        Assert.True(link.CanDelete)
         project.UserDefinedTacProjectLinkedProjects.Remove(link)
         Assert.Single(project.ListOfDeleteRequestForLinkedProjects)
         Assert.True(Save(projects))
@@ -245,6 +246,7 @@ INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_ID, MEMBER_MASTER_C
         link = CType(project.UserDefinedTacProjectLinkedProjects.AddNew(), UserDefinedTacProjectLinkedProject)
         link.LinkedProjectId = 30
         link.LinkTypeString = "CHILD"
+        Assert.True(link.CanDelete)
         Assert.True(Save(projects))
         Assert.Equal("10|30;30|10", Rows("SELECT PROJECT_ID, LINKED_PROJECT_ID FROM USR_TAC_PROJECT_LINKED_PROJECT ORDER BY 1"))
     End Sub
@@ -303,6 +305,14 @@ INSERT INTO USR_TAC_PROJECT_TIME_SLIP (TIME_SLIP_ID, PROJECT_ID, MEMBER_MASTER_C
         second.PriceEndDate = #2026-06-01#
         Assert.False(Save(projects))
         Assert.Contains("InvalidDateIssue:Warning1", Issues(projects))
+
+        Sql("INSERT INTO USR_TAC_PROJECT_RATE_CODE (PROJECT_ID, PRODUCT_ID, RATE_STRUCTURE, RATE_CODE) VALUES (1, 50, 'LIST', 'SNR');
+INSERT INTO USR_TAC_PROJECT_PRICING (PROJECT_ID, PRODUCT_ID, RATE_STRUCTURE, RATE_CODE, CURRENCY_CODE, PRICE_BEGIN_DATE) VALUES
+ (1, 50, 'LIST', 'SNR', 'USD', '2025-06-01 00:00:00'), (1, 50, 'LIST', 'STD', 'USD', '2025-01-01 00:00:00');")
+        Dim all = Collection(Of UserDefinedTacProjectPricingList)("UserDefinedTacProjectPricingList")
+        all.Filter.Add("ProjectId", 1)
+        all.Fill()
+        Assert.True(Save(all))
     End Sub
 
 End Class

@@ -36,6 +36,8 @@ Public Class ProjectTypeTests
         Assert.Equal("", service.ServiceCode)
         service.ServiceCode = " TRAIN "
         Assert.Equal("TRAIN Training", $"{service.ServiceCode} {service.ServiceCodeDesc}")
+        service.ServiceCode = Nothing
+        Assert.Equal("", service.ServiceCode)
     End Sub
 
     <Fact>
@@ -75,7 +77,9 @@ Public Class ProjectTypeTests
 
         Dim other = CType(products.AddNew(), UserDefinedTacProjectTypeProduct)
         Assert.False(other.ValidateSubgroup("C300", 0))
+        Assert.True(other.ValidationIssues.Contains(ProjectTypeProductSubgroupValidationIssues.GetKey(other)))
         Assert.True(other.ValidateSubgroup("C300", 1))
+        Assert.False(other.ValidationIssues.Contains(ProjectTypeProductSubgroupValidationIssues.GetKey(other)))
     End Sub
 
     <Fact>

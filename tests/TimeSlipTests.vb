@@ -200,8 +200,11 @@ INSERT INTO USR_TAC_PROJECT_ACTIVITY (PROJECT_ID, SERVICE_CODE, ACTIVITY_CODE) V
         Dim slip = NewSlip(slips)
         slip.RoleCode = "MANAGER"
         slip.Contact = "Bob"
+        slip.PrivilegedInfo = "secret"
         Dim copy = CType(slips.AddNew(), UserDefinedTacProjectTimeSlip)
         slip.CopyTimeSlip(copy)
+        Sql("INSERT INTO PSM_USER_ACCESS_POINT (USER_ID, ACCESS_POINT) VALUES ('ADMIN', 'USR_VIEW_PRIVILEGE_INFO')")
+        Assert.Equal("secret", copy.PrivilegedInfo)
 
         Assert.Equal("10|DEF|JDOE|AUDIT|FIELD|MANAGER|7.75|Acme Corp|C300|Bob|True",
                      $"{copy.ProjectId}|{copy.ProjectCode}|{copy.StaffUserId}|{copy.ServiceCode}|{copy.ActivityCode}|{copy.RoleCode}|{copy.ReportedHours}|{copy.MemberName}|{copy.SubsidiaryMasterCustomerId}|{copy.Contact}|{copy.Required("Description")}")

@@ -98,9 +98,9 @@ Namespace CustomerInfo
             requestInsert.AddColumn("OPTION_SHORT_SUBNAME", SubCode, True)
             requestInsert.AddColumn("OPTION_DESCR", Description, True)
             requestInsert.AddColumn("OPTED_IN_FLAG", "Y", True)
-            requestInsert.AddColumn("OPTED_IN_DATE", TIMSS.Global.ServerDateTime().Date().ToString(), True)
+            requestInsert.AddColumn("OPTED_IN_DATE", Functions.InvariantDateFormat(TIMSS.Global.ServerDateTime().Date()), True)
             requestInsert.AddColumn("ADDOPER", Me.AddedBy, True)
-            requestInsert.AddColumn("ADDDATE", TIMSS.Global.ServerDateTime().Date().ToString(), True)
+            requestInsert.AddColumn("ADDDATE", Functions.InvariantDateFormat(TIMSS.Global.ServerDateTime().Date()), True)
             Return requestInsert
         End Function
 
@@ -108,11 +108,11 @@ Namespace CustomerInfo
             Dim requestUpdate As New DataAccess.UpdateRequest()
             requestUpdate.TableName = "CUS_OPT_IN"
             requestUpdate.AddColumn("OPTED_IN_FLAG", "Y", True)
-            requestUpdate.AddColumn("OPTED_IN_DATE", TIMSS.Global.ServerDateTime().Date().ToString(), True)
+            requestUpdate.AddColumn("OPTED_IN_DATE", Functions.InvariantDateFormat(TIMSS.Global.ServerDateTime().Date()), True)
             ' Switching back to opted in also clears any earlier opt-out date.
             requestUpdate.AddColumn("OPTED_OUT_DATE", DBNull.Value.ToString(), True)
             requestUpdate.AddColumn("MODOPER", Me.AddedBy, True)
-            requestUpdate.AddColumn("MODDATE", TIMSS.Global.ServerDateTime().Date.ToString, True)
+            requestUpdate.AddColumn("MODDATE", Functions.InvariantDateFormat(TIMSS.Global.ServerDateTime().Date), True)
             ' This value is a column expression that increments the stored counter, not a literal.
             requestUpdate.AddColumn("CONCURRENCY_ID", "CONCURRENCY_ID + 1", False)
             requestUpdate.AddCondition(String.Format("CUS_OPT_IN_ID = '{0}'", CusOptInID))
@@ -223,8 +223,9 @@ Namespace CustomerInfo
 
         ''' <summary>
         ''' A relationship counts only if it points to the same related master/sub customer and
-        ''' matches type, code and reciprocal code. For EMPLOYMENT it must also be the primary
-        ''' employer. It must have begun by today and have no end date, or one of today or later.
+        ''' matches type, code and reciprocal code, case-insensitively. For EMPLOYMENT it must also
+        ''' be the primary employer. It must have begun by today and have no end date, or one of
+        ''' today or later.
         ''' </summary>
         Private Function IsRelationExistsWithCustomer(ByVal oCustomer As Customer, ByVal oRelatedCustomer As Customer, ByVal strRelationshipType As String, ByVal strRelationshipcode As String, ByVal strReciprocalCode As String) As Boolean
             Dim boolIsRelationExists As Boolean = False
@@ -232,9 +233,9 @@ Namespace CustomerInfo
             If oCustomer IsNot Nothing AndAlso oCustomer.Relationships IsNot Nothing AndAlso oCustomer.Relationships.Count > 0 Then
                 boolIsRelationExists = (From oRelationship As User.CustomerInfo.CustomerRelationship In oCustomer.Relationships Where TIMSS.Common.Utilities.StringsEqual(oRelationship.RelatedMasterCustomerId, oRelatedCustomer.MasterCustomerId) _
                                                                                             AndAlso oRelationship.RelatedSubCustomerId = oRelatedCustomer.SubCustomerId _
-                                                                                            AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.RelationshipTypeString, strRelationshipType) _
-                                                                                            AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.RelationshipCodeString, strRelationshipcode) _
-                                                                                            AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.ReciprocalCodeString, strReciprocalCode) _
+                                                                                            AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.RelationshipTypeString, strRelationshipType, True) _
+                                                                                            AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.RelationshipCodeString, strRelationshipcode, True) _
+                                                                                            AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.ReciprocalCodeString, strReciprocalCode, True) _
                                     AndAlso ((TIMSS.Common.Utilities.StringsEqual(strRelationshipType, "EMPLOYMENT")) AndAlso oRelationship.PrimaryEmployerFlag OrElse Not TIMSS.Common.Utilities.StringsEqual(strRelationshipType, "EMPLOYMENT")) _
                                                                                             AndAlso oRelationship.BeginDate <= TIMSS.Global.App.ServerDateTime().Date() _
                                                                                             AndAlso (oRelationship.EndDate <> Nothing AndAlso oRelationship.EndDate >= TIMSS.Global.App.ServerDateTime().Date OrElse oRelationship.EndDate = Nothing) _

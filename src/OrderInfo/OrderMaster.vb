@@ -439,12 +439,12 @@ Namespace OrderInfo
                     .AddColumn("SUB_CUSTOMER_ID", TIMSS.Common.Functions.QuoteString(CStr(Me.BillToCustomer.SubCustomerId)))
                     .AddColumn("PO_NUMBER", TIMSS.Common.Functions.QuoteString(Me.PONumber))
                     .AddColumn("PO_TYPE", TIMSS.Common.Functions.QuoteString(strProductClassPurchaseOrderType))
-                    .AddColumn("BEGIN_DATE", TIMSS.Common.Functions.QuoteString(CStr(TIMSS.Global.ServerDateTime.Date)))
+                    .AddColumn("BEGIN_DATE", TIMSS.Common.Functions.QuoteString(TIMSS.Common.Functions.InvariantDateFormat(TIMSS.Global.ServerDateTime.Date)))
 
                     ' Ends the new row the day before a future-dated PO with the same number
                     ' begins, so the two date ranges do not overlap.
                     If (poBeginDate > TIMSS.Global.ServerDateTime.Date) Then
-                        .AddColumn("END_DATE", TIMSS.Common.Functions.QuoteString(CStr(poBeginDate.AddDays(-1))))
+                        .AddColumn("END_DATE", TIMSS.Common.Functions.QuoteString(TIMSS.Common.Functions.InvariantDateFormat(poBeginDate.AddDays(-1))))
                     End If
 
                     .AddColumn("ADDOPER", TIMSS.Common.Functions.QuoteString(TIMSS.Global.App.Context.UserId))

@@ -61,10 +61,10 @@ Public Class OBNORACommon
             Next
             Dim oQueryRes As SQLObjects.IQueryResult = App.Execute(New SqlObjects.QueryRequest(oStoredProcRequest, Nothing))
             ' On a failed or table-less result that carries a message, the first message goes to
-            ' ErrorMessage and Nothing is returned.
-            If (oQueryRes.Success = False OrElse oQueryRes.DataSet.Tables.Count = 0) AndAlso oQueryRes.ValidationMessages IsNot Nothing Then
+            ' ErrorMessage and Nothing is returned. A failed result without one also returns Nothing.
+            If (oQueryRes.Success = False OrElse oQueryRes.DataSet.Tables.Count = 0) AndAlso oQueryRes.ValidationMessages IsNot Nothing AndAlso oQueryRes.ValidationMessages.Count > 0 Then
                 ErrorMessage = oQueryRes.ValidationMessages(0)
-            Else
+            ElseIf oQueryRes.Success Then
                 oRet = oQueryRes.DataSet
             End If
         End If
@@ -318,10 +318,10 @@ Public Class OBNORACommon
                 ' "'A','B'".
                 oSB.Append("'" & oCode.Code & "',")
             Next
-            strProjectStatus = oSB.ToString()
-            If Not String.IsNullOrEmpty(strProjectStatus) Then
-                strProjectStatus = strProjectStatus.Substring(0, strProjectStatus.Length - 1)
+            If oSB.Length > 0 Then
+                oSB.Length -= 1
             End If
+            strProjectStatus = oSB.ToString()
         End If
 
         Return strProjectStatus
@@ -342,10 +342,10 @@ Public Class OBNORACommon
             For Each oCode In oTimeslipStatusForReview
                 oSB.Append("'" & oCode.Code & "',")
             Next
-            strDefaultTimeSlipStatuForReview = oSB.ToString
-            If Not String.IsNullOrEmpty(strDefaultTimeSlipStatuForReview) Then
-                strDefaultTimeSlipStatuForReview = strDefaultTimeSlipStatuForReview.Substring(0, strDefaultTimeSlipStatuForReview.Length - 1)
+            If oSB.Length > 0 Then
+                oSB.Length -= 1
             End If
+            strDefaultTimeSlipStatuForReview = oSB.ToString
 
         End If
 
@@ -356,9 +356,9 @@ Public Class OBNORACommon
         Dim oSB As New StringBuilder()
         Dim ds As DataSet
         Dim DR As DataAccess.SimpleRequest = Nothing
-        ' The shared field is replaced by a new list on every call. Lists returned by earlier
-        ' calls are not changed by later ones.
-        oProjectTypeList = New API.Core.CodeList()
+        ' Each call fills a list of its own. Lists returned by earlier calls are not changed by
+        ' later ones.
+        Dim oProjectTypeList As API.Core.ICodeList = New API.Core.CodeList()
 
         ' Single quotes are doubled so the user id stays inside the SQL string literal. A Nothing
         ' user id becomes an empty string.

@@ -63,8 +63,8 @@ Namespace TranscriptInfo
         ''' <remarks></remarks>
         Private Function UpdateWebText(ByVal orgId As String, ByVal orgUnitId As String, ByVal courseCode As String, ByVal textTypeCode As String, ByVal userId As String) As Boolean
             Dim strError As String = String.Empty
-            ' Starts as True and stays True when no dataset or no ParameterReturnValues table
-            ' comes back. Only a nonzero error number read below makes it False.
+            ' Starts as True and stays True when no ParameterReturnValues table comes back. A
+            ' failed call, which returns no dataset, or a nonzero error number makes it False.
             Dim success As Boolean = True
             ' Save the web text for the specified course and text type
             Dim ospParam As New SqlObjects.StoredProcedureParameterItems
@@ -89,6 +89,8 @@ Namespace TranscriptInfo
                     strError = dsRet.Tables("ParameterReturnValues").Rows(1).Item(1)
                     success = False
                 End If
+            ElseIf dsRet Is Nothing Then
+                success = False
             End If
             Return success
         End Function

@@ -43,7 +43,9 @@ Namespace UserDefinedInfo
         End Function
         Public Shared Sub Assert(ByVal Expression As Boolean, ByVal BusinessObject As API.Core.BusinessObject, ByVal DateIssueType As String)
             If Expression Then
-                BusinessObject.ValidationIssues.Add(New ProjectTimeSlipValidationIssues(BusinessObject, DateIssueType))
+                If Not BusinessObject.ValidationIssues.Contains(GetKey(BusinessObject, DateIssueType)) Then
+                    BusinessObject.ValidationIssues.Add(New ProjectTimeSlipValidationIssues(BusinessObject, DateIssueType))
+                End If
             Else
                 ' False removes only the issue of the given type. Other time-slip issues on the
                 ' record stay.

@@ -95,10 +95,9 @@ Namespace UserDefinedInfo
                 Return MyBase.ActivityCode
             End Get
             Set
-                ' The value must not be Nothing, because it is trimmed first. A trimmed code that
-                ' finds an entry with an empty code stores Nothing, so only codes in the list are
-                ' kept.
-                Dim oCodeEntry As ICodeEntry = ActivityCodeList.Item(value.Trim())
+                ' A trimmed code, or Nothing, that finds an entry with an empty code stores
+                ' Nothing, so only codes in the list are kept.
+                Dim oCodeEntry As ICodeEntry = ActivityCodeList.Item(Trim(value))
 
                 If Not String.IsNullOrEmpty(oCodeEntry.Code) Then
                     MyBase.ActivityCode = value.Trim()

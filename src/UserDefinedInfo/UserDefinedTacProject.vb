@@ -53,9 +53,9 @@ Namespace UserDefinedInfo
                 ' PopulateStaffUserList only queries when this cache is Nothing, so it is cleared
                 ' before every type change. If the new type is rejected, the list stays Nothing.
                 _StaffuerList = Nothing
-                ' The value must not be Nothing, because Trim is called on it. When the looked-up
-                ' entry has an empty Code, the type is stored as Nothing instead of the text.
-                If String.IsNullOrEmpty(ProjectTypeList(value.Trim()).Code) Then
+                ' When the looked-up entry has an empty Code, or the value is Nothing, the type is
+                ' stored as Nothing instead of the text.
+                If String.IsNullOrEmpty(ProjectTypeList(Trim(value)).Code) Then
                     MyBase.ProjectType = Nothing
                 Else
                     MyBase.ProjectType = value.Trim()
@@ -770,7 +770,7 @@ Namespace UserDefinedInfo
             oUpdateRequest.TableName = "USR_TAC_PROJECT_TIME_SLIP"
             oUpdateRequest.AddColumn("PROJECT_OWNER", Me.ProjectOwner, True)
             oUpdateRequest.AddColumn("MODOPER", Me.AddModOperatorAlias, True)
-            oUpdateRequest.AddColumn("MODDATE", ServerDateTime.ToString(), True)
+            oUpdateRequest.AddColumn("MODDATE", Functions.InvariantDateFormat(ServerDateTime), True)
             ' Passed with False, unlike the literal values above, because the value is a column
             ' expression that increments the stored counter.
             oUpdateRequest.AddColumn("CONCURRENCY_ID", "CONCURRENCY_ID + 1", False)
@@ -785,7 +785,7 @@ Namespace UserDefinedInfo
             oUpdateRequest.TableName = "USR_TAC_PROJECT_TIME_SLIP"
             oUpdateRequest.AddColumn("PROJECT_STATUS", Me.ProjectStatusString, True)
             oUpdateRequest.AddColumn("MODOPER", Me.AddModOperatorAlias, True)
-            oUpdateRequest.AddColumn("MODDATE", ServerDateTime.ToString(), True)
+            oUpdateRequest.AddColumn("MODDATE", Functions.InvariantDateFormat(ServerDateTime), True)
             oUpdateRequest.AddColumn("CONCURRENCY_ID", "CONCURRENCY_ID + 1", False)
             oUpdateRequest.AddCondition(String.Format("PROJECT_ID = '{0}'", Me.ProjectId))
 

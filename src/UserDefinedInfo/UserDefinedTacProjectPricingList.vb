@@ -88,7 +88,7 @@ Namespace UserDefinedInfo
             Schema.Add(New DecimalValuePropertyInfo() With {
                 .Name = "QuarterHourRate",
                 .ColumnName = Nothing,
-                .Type = GetType(System.Int32),
+                .Type = GetType(System.Decimal),
                 .PropertyType = PropertyTypeEnum.ValueProperty,
                 .Caption = "Quarter Hour Rate",
                 .Description = "Quarter Hour Rate.",
@@ -208,9 +208,9 @@ Namespace UserDefinedInfo
                 End If
             Else
                 ' An unlimited last row whose key has other rows gets an end one day before the
-                ' begin of the rate code list's row at this index.
+                ' begin of the rate code list's row at this index, when that list has one.
                 If oPrice.PriceEndDate = Date.MinValue AndAlso GetCountForKey(oPrice) > 1 Then
-                    If IsKeyMatch(oPrice, oPrice.UserDefinedTacProjectRateCode.UserDefinedTacProjectPricingList.Item(CurrentIndex)) Then
+                    If CurrentIndex < oPrice.UserDefinedTacProjectRateCode.UserDefinedTacProjectPricingList.Count AndAlso IsKeyMatch(oPrice, oPrice.UserDefinedTacProjectRateCode.UserDefinedTacProjectPricingList.Item(CurrentIndex)) Then
                         oPrice.SourceRow("PRICE_END_DATE") = oPrice.UserDefinedTacProjectRateCode.UserDefinedTacProjectPricingList.Item(CurrentIndex).PriceBeginDate.AddDays(-1)
                     End If
                 ElseIf oPrice.PriceEndDate <> Date.MinValue AndAlso GetCountForKey(oPrice) = 1 Then

@@ -64,7 +64,7 @@ Namespace UserDefinedInfo
       Set(ByVal Value As String)
         ' Any change of service clears the activity first, because an activity is only valid under
         ' its own service.
-        If Not Utilities.StringsEqual(MyBase.ServiceCode, Value.Trim(), True) Then
+        If Not Utilities.StringsEqual(MyBase.ServiceCode, Trim(Value), True) Then
           ActivityCode = String.Empty
         End If
 
@@ -716,7 +716,7 @@ Namespace UserDefinedInfo
 
     Private Sub ValidateTime()
       ' Reported hours must be above zero and at most 24. Exactly 24 passes.
-      ProjectTimeSlipValidationIssues.Assert(ReportedHours = 0, Me, "ReportedHoursAreZero")
+      ProjectTimeSlipValidationIssues.Assert(ReportedHours <= 0, Me, "ReportedHoursAreZero")
       ProjectTimeSlipValidationIssues.Assert(ReportedHours > 24, Me, "ReportedHoursMoreThan24")
     End Sub
 
@@ -789,7 +789,8 @@ Namespace UserDefinedInfo
           .SubsidiaryMasterCustomerId = SubsidiaryMasterCustomerId
           .SubsidiarySubcustomerId = SubsidiarySubcustomerId
           .TimeSlipDate = TimeSlipDate
-          .PrivilegedInfo = PrivilegedInfo
+          ' The stored text, not the message a user without the access point reads.
+          .PrivilegedInfo = MyBase.PrivilegedInfo
 
           ' The copy's role list is reloaded for its own project and staff user before RoleCode,
           ' whose setter only accepts listed roles.

@@ -74,7 +74,7 @@ Namespace UserDefinedInfo
                 ' The code is checked against the list for the current ServiceCode, so set
                 ' ServiceCode first. An entry with an empty Code counts as unknown, and the
                 ' activity code is then set to Nothing.
-                If ActivityCodeList(value.Trim).Code <> String.Empty Then
+                If ActivityCodeList(Trim(value)).Code <> String.Empty Then
                     MyBase.ActivityCode = value.Trim
                 Else
                     MyBase.ActivityCode = Nothing

@@ -106,7 +106,7 @@ Namespace UserDefinedInfo
                     ProjectTypeProductSubgroupValidationIssues.Assert(True, Me)
                 End If
             End If
-            ProjectTypeProductSubgroupValidationIssues.Assert(False, Me)
+            ProjectTypeProductSubgroupValidationIssues.Assert(blnExist, Me)
             Return Not blnExist
 
         End Function

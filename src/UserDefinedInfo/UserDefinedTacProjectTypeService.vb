@@ -52,9 +52,9 @@ Namespace UserDefinedInfo
                 Return MyBase.ServiceCode
             End Get
             Set(ByVal value As String)
-                ' An entry with an empty Code counts as unknown and clears the service code.
-                ' Otherwise the trimmed input is stored.
-                If Not ServiceCodeList(value.Trim).Code = String.Empty Then
+                ' An entry with an empty Code counts as unknown and clears the service code, as
+                ' Nothing does. Otherwise the trimmed input is stored.
+                If Not ServiceCodeList(Trim(value)).Code = String.Empty Then
                     MyBase.ServiceCode = value.Trim
                 Else
                     MyBase.ServiceCode = Nothing
