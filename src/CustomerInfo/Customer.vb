@@ -74,29 +74,28 @@ Namespace CustomerInfo
                 ' Cached after the first successful query. A failed query leaves it Nothing, so
                 ' the next read queries again.
                 If _timeSlipsForMainPage Is Nothing Then
-                    Dim reporting1 As String = "USR_TAC_PROJECT_TIME_SLIP"
-                    Dim strPersolib As String = String.Empty
-                    Dim req As SqlObjects.SelectRequest = New SqlObjects.SelectRequest(reporting1)
-                    req.Tables.Add(reporting1)
-                    req.Tables(reporting1).ResultColumns.Add("STAFF_USER_ID")
-                    req.Tables(reporting1).ResultColumns.Add("TIME_SLIP_DATE")
-                    req.Tables(reporting1).ResultColumns.Add("PROJECT_TYPE")
-                    req.Tables(reporting1).ResultColumns.Add("SERVICE_CODE")
-                    req.Tables(reporting1).ResultColumns.Add("ACTIVITY_CODE")
-                    req.Tables(reporting1).ResultColumns.Add("REPORTED_HOURS")
+                    Dim strTableName As String = "USR_TAC_PROJECT_TIME_SLIP"
+                    Dim req As SqlObjects.SelectRequest = New SqlObjects.SelectRequest(strTableName)
+                    req.Tables.Add(strTableName)
+                    req.Tables(strTableName).ResultColumns.Add("STAFF_USER_ID")
+                    req.Tables(strTableName).ResultColumns.Add("TIME_SLIP_DATE")
+                    req.Tables(strTableName).ResultColumns.Add("PROJECT_TYPE")
+                    req.Tables(strTableName).ResultColumns.Add("SERVICE_CODE")
+                    req.Tables(strTableName).ResultColumns.Add("ACTIVITY_CODE")
+                    req.Tables(strTableName).ResultColumns.Add("REPORTED_HOURS")
 
-                    req.QueryParameters.Add(reporting1, "MEMBER_MASTER_CUSTOMER_ID", "MEMBER_MASTER_CUSTOMER_ID", MasterCustomerId)
-                    req.QueryParameters.Add(reporting1, "MEMBER_SUB_CUSTOMER_ID", "MEMBER_SUB_CUSTOMER_ID", SubCustomerId)
+                    req.QueryParameters.Add(strTableName, "MEMBER_MASTER_CUSTOMER_ID", "MEMBER_MASTER_CUSTOMER_ID", MasterCustomerId)
+                    req.QueryParameters.Add(strTableName, "MEMBER_SUB_CUSTOMER_ID", "MEMBER_SUB_CUSTOMER_ID", SubCustomerId)
                     ' The main page includes slips dated exactly one year back (>=), but the
                     ' detail page uses > and leaves them out.
-                    req.QueryParameters.Add(reporting1, "TIME_SLIP_DATE", "TIME_SLIP_DATE", _dateOneYearBack, ParameterDirection.Input, SqlObjects.QueryOperatorType.GreaterThanEquals)
+                    req.QueryParameters.Add(strTableName, "TIME_SLIP_DATE", "TIME_SLIP_DATE", _dateOneYearBack, ParameterDirection.Input, SqlObjects.QueryOperatorType.GreaterThanEquals)
                     req.MaxRows = _timeSlipCount
                     ' Newest first, so the MaxRows cut keeps the most recent slips.
-                    req.OrderByColumns.Add(reporting1, "TIME_SLIP_DATE", False)
+                    req.OrderByColumns.Add(strTableName, "TIME_SLIP_DATE", False)
 
-                    Dim ds As SqlObjects.IQueryResult = App.Execute(req)
-                    If ds.Success AndAlso ds.DataSet IsNot Nothing Then
-                        _timeSlipsForMainPage = ds.DataSet
+                    Dim oQueryResult As SqlObjects.IQueryResult = App.Execute(req)
+                    If oQueryResult.Success AndAlso oQueryResult.DataSet IsNot Nothing Then
+                        _timeSlipsForMainPage = oQueryResult.DataSet
                     End If
                 End If
                 Return _timeSlipsForMainPage
@@ -122,19 +121,19 @@ Namespace CustomerInfo
 
         Public Overrides Function GetCommands() As IRequestSet
             Dim requestSet As IRequestSet = MyBase.GetCommands()
-            Dim userDefinedAllowEmployeeSolicitationFlagNew As Boolean = False
+            Dim originalAllowEmployeeSolicitationFlag As Boolean = False
             If Utilities.StringsEqual(CStr(MyBase.GetOriginalPropertyValue("UserDefinedAllowEmployeeSolicitationFlag")), "Y", True) Then
-                userDefinedAllowEmployeeSolicitationFlagNew = True
+                originalAllowEmployeeSolicitationFlag = True
             End If
             ' Only a company record ("C") with relationships pushes its setting to employees, and
             ' only when the flag differs from its originally loaded value, so an unchanged flag
             ' adds no extra request.
-            If userDefinedAllowEmployeeSolicitationFlagNew <> Me.UserDefinedAllowEmployeeSolicitationFlag AndAlso
+            If originalAllowEmployeeSolicitationFlag <> Me.UserDefinedAllowEmployeeSolicitationFlag AndAlso
                 Utilities.StringsEqual(Me.RecordType, "C", True) AndAlso
                  Me.Relationships IsNot Nothing AndAlso Me.Relationships.Count > 0 Then
                 ' The update is added to the same request set as the customer save, so it runs as
                 ' part of that save.
-                SynchronizeEmployeeSoliciation(requestSet, Me.UserDefinedAllowEmployeeSolicitationFlag)
+                SynchronizeEmployeeSolicitation(requestSet, Me.UserDefinedAllowEmployeeSolicitationFlag)
             End If
 
             Return requestSet
@@ -144,7 +143,7 @@ Namespace CustomerInfo
         ''' Builds the procedure call as text. Quoted values go through QuoteString, and
         ''' SubCustomerId is written unquoted as a number.
         ''' </summary>
-        Private Sub SynchronizeEmployeeSoliciation(ByRef oRequestSet As IRequestSet, usrAllowEmployeeSolicitationFlag As Boolean)
+        Private Sub SynchronizeEmployeeSolicitation(ByRef oRequestSet As IRequestSet, usrAllowEmployeeSolicitationFlag As Boolean)
             Dim oDatabaseRequest As DataAccess.SimpleRequest = Nothing
             Dim oSql As New StringBuilder
             With oSql
