@@ -44,8 +44,8 @@ Namespace OrderInfo
 
             ' A one-to-one list property resolves the customer from the order's user-defined
             ' attention ids. With MinOccurs 0, an order may have no attention customer.
-            Dim mobjInterest As New ListPropertyInfo
-            With mobjInterest
+            Dim oAttentionCustomerPropertyInfo As New ListPropertyInfo
+            With oAttentionCustomerPropertyInfo
                 .Name = "AttentionCustomerInfo"
                 .Type = GetType(API.CustomerInfo.ICustomer)
                 .PropertyType = PropertyTypeEnum.ListProperty
@@ -69,7 +69,7 @@ Namespace OrderInfo
                 .Relationship.RelationshipType = RelationshipTypeEnum.OneToOneRelationship
                 .AccessModifier = AccessModifiers.Get
             End With
-            Me.Schema.Add(mobjInterest)
+            Me.Schema.Add(oAttentionCustomerPropertyInfo)
 
         End Sub
 

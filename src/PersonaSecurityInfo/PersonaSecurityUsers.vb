@@ -40,7 +40,7 @@ Namespace PersonaSecurityInfo
             MyBase.InitializeSchema()
 
             'Project Owner TimeSlip
-            Dim oProjectRoleCollectionPropertyInfo As New ListPropertyInfo With
+            Dim oProjectOwnerTimeSlipsPropertyInfo As New ListPropertyInfo With
                {.Name = "UserDefinedTacProjectOwnerTimeSlips",
                 .Type = GetType(User.UserDefinedInfo.IUserDefinedTacProjectTimeSlips),
                 .PropertyType = Enumerations.PropertyTypeEnum.CollectionInfo,
@@ -51,15 +51,15 @@ Namespace PersonaSecurityInfo
 
             ' Links each time slip whose ProjectOwner equals this user's UserId, one-to-many.
             ' MinOccurs 0 lets a user have no slips.
-            With oProjectRoleCollectionPropertyInfo.Relationship
+            With oProjectOwnerTimeSlipsPropertyInfo.Relationship
                 .TargetCollectionInterface = GetType(User.UserDefinedInfo.IUserDefinedTacProjectTimeSlips)
                 .MinOccurs = 0
                 .Add(New RelationshipPair("UserId", "ProjectOwner",
                                           True, Enumerations.ValuePropogationFlags.ListItem))
                 .RelationshipType = Enumerations.RelationshipTypeEnum.OneToMany
             End With
-            oProjectRoleCollectionPropertyInfo.AccessModifier = Enumerations.AccessModifiers.Public
-            Schema.Add(oProjectRoleCollectionPropertyInfo)
+            oProjectOwnerTimeSlipsPropertyInfo.AccessModifier = Enumerations.AccessModifiers.Public
+            Schema.Add(oProjectOwnerTimeSlipsPropertyInfo)
 
 
             'Project List Property 

@@ -36,20 +36,20 @@ Namespace UserDefinedInfo
 
 #End Region
 
-        Public Shared Function GetKey(ByVal BusinessObject As API.Core.IBusinessObject, ByVal DateIssueType As String) As String
+        Public Shared Function GetKey(ByVal BusinessObject As API.Core.IBusinessObject, ByVal IssueType As String) As String
             ' The key has the form "{Guid}:{full type name}:{IssueType}", for example ending in
             ' ":InvalidServiceCode".
-            Return String.Format("{0}:{1}:{2}", BusinessObject.Guid, GetType(ProjectTimeSlipValidationIssues).FullName, DateIssueType)
+            Return String.Format("{0}:{1}:{2}", BusinessObject.Guid, GetType(ProjectTimeSlipValidationIssues).FullName, IssueType)
         End Function
-        Public Shared Sub Assert(ByVal Expression As Boolean, ByVal BusinessObject As API.Core.BusinessObject, ByVal DateIssueType As String)
+        Public Shared Sub Assert(ByVal Expression As Boolean, ByVal BusinessObject As API.Core.BusinessObject, ByVal IssueType As String)
             If Expression Then
-                If Not BusinessObject.ValidationIssues.Contains(GetKey(BusinessObject, DateIssueType)) Then
-                    BusinessObject.ValidationIssues.Add(New ProjectTimeSlipValidationIssues(BusinessObject, DateIssueType))
+                If Not BusinessObject.ValidationIssues.Contains(GetKey(BusinessObject, IssueType)) Then
+                    BusinessObject.ValidationIssues.Add(New ProjectTimeSlipValidationIssues(BusinessObject, IssueType))
                 End If
             Else
                 ' False removes only the issue of the given type. Other time-slip issues on the
                 ' record stay.
-                Dim strKey As String = GetKey(BusinessObject, DateIssueType)
+                Dim strKey As String = GetKey(BusinessObject, IssueType)
                 If BusinessObject.ValidationIssues.Contains(strKey) Then
                     BusinessObject.ValidationIssues.Remove(strKey)
                 End If

@@ -17,15 +17,15 @@ Namespace UserDefinedInfo
 		''' <returns>The new User Defined Tac Activity Code</returns>
 		Public Overrides Function AddNew() As TIMSS.API.User.UserDefinedInfo.IUserDefinedTacActivityCode
 			' The base may return an item whose row is detached from any table.
-			Dim oNewUserDefinedCommanuCode = MyBase.AddNew()
+			Dim oUserDefinedTacActivityCode = MyBase.AddNew()
 			' A detached row is added to the table of the same name in this collection's dataset,
 			' so the new record is part of the dataset. A row that already belongs to a table is
 			' left alone, because DataRowCollection.Add rejects a row that is already in a table.
-			If CType(oNewUserDefinedCommanuCode, TIMSS.API.Core.IBusinessObject).SourceRow.RowState = DataRowState.Detached Then
-				Me.Dataset.Tables(CType(oNewUserDefinedCommanuCode, TIMSS.API.Core.IBusinessObject).SourceRow.Table.TableName).Rows.Add(CType(oNewUserDefinedCommanuCode, TIMSS.API.Core.IBusinessObject).SourceRow)
+			If oUserDefinedTacActivityCode.SourceRow.RowState = DataRowState.Detached Then
+				Me.Dataset.Tables(oUserDefinedTacActivityCode.SourceRow.Table.TableName).Rows.Add(oUserDefinedTacActivityCode.SourceRow)
 			End If
 
-			Return oNewUserDefinedCommanuCode
+			Return oUserDefinedTacActivityCode
 		End Function
 
 		''' <summary>

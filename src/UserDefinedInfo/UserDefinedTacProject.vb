@@ -25,7 +25,7 @@ Namespace UserDefinedInfo
 #Region " Private Variables "
 
         Private _ProjectTypeList As ICodeList
-        Private _StaffuerList As DataTable = Nothing
+        Private _StaffUserList As DataTable = Nothing
         Private _listOfDeleteRequestForLinkedProjects As List(Of DeleteRequest) = Nothing
         Private _membershipServiceAppParamValue As String = String.Empty
 
@@ -52,7 +52,7 @@ Namespace UserDefinedInfo
             Set(ByVal value As String)
                 ' PopulateStaffUserList only queries when this cache is Nothing, so it is cleared
                 ' before every type change. If the new type is rejected, the list stays Nothing.
-                _StaffuerList = Nothing
+                _StaffUserList = Nothing
                 ' When the looked-up entry has an empty Code, or the value is Nothing, the type is
                 ' stored as Nothing instead of the text.
                 If String.IsNullOrEmpty(ProjectTypeList(Trim(value)).Code) Then
@@ -175,7 +175,7 @@ Namespace UserDefinedInfo
                 ' Returns Nothing when there is no project type or when the query did not succeed.
                 ' In both cases the next read tries again.
                 Call PopulateStaffUserList(ProjectType)
-                Return _StaffuerList
+                Return _StaffUserList
             End Get
         End Property
 
@@ -637,7 +637,7 @@ Namespace UserDefinedInfo
         ''' </summary>
         Private Sub PopulateStaffUserList(ByVal projectType As String)
             ' A loaded list is reused until the ProjectType setter clears it.
-            If _StaffuerList Is Nothing AndAlso Not String.IsNullOrEmpty(projectType) Then
+            If _StaffUserList Is Nothing AndAlso Not String.IsNullOrEmpty(projectType) Then
                 Dim oSelectRequest As New SelectRequest("oSelectRequest")
                 oSelectRequest.Tables.Add("USR_TAC_PROJECT_TYPE", "USR_TAC_PROJECT_TYPE")
                 oSelectRequest.Tables.Add("USR_TAC_PROJECT_TYPE_ROLE", "USR_TAC_PROJECT_TYPE_ROLE")
@@ -673,7 +673,7 @@ Namespace UserDefinedInfo
                 Dim returnResult As IQueryResult = App.Execute(oSelectRequest)
                 ' On failure the field stays Nothing, so nothing is cached.
                 If returnResult.Success AndAlso returnResult.DataSet IsNot Nothing AndAlso returnResult.DataSet.Tables(0) IsNot Nothing Then
-                    Me._StaffuerList = returnResult.DataSet.Tables(0)
+                    Me._StaffUserList = returnResult.DataSet.Tables(0)
                 End If
             End If
         End Sub

@@ -26,7 +26,7 @@ Namespace UserDefinedInfo
     Private _staffUserName As String = String.Empty
     Private _timeslipRoleList As ICodeList
     Private _boolPrivilegedInfoAccessPointPermission As Boolean = False
-    Private currentUserId As String = Nothing
+    Private _savedStaffUserId As String = Nothing
     Dim oPersonaSecurityGroupMembers As PersonaSecurityGroupMembers = Nothing
 #End Region
 
@@ -464,7 +464,7 @@ Namespace UserDefinedInfo
       Dim reqUpdateStaffUserId As DataAccess.UpdateRequest = Nothing
 
       ' This is kept so CopyTimeSlip can give a copy the staff user this slip was saved with.
-      currentUserId = StaffUserId
+      _savedStaffUserId = StaffUserId
 
       ' A new slip, or a change to reported hours, copies reported hours into billable hours while
       ' the slip is PENDING. This happens before the base commands are built, so in those cases a
@@ -477,8 +477,8 @@ Namespace UserDefinedInfo
       ' The staff user captured above is written by a separate update, added after the base
       ' commands. This happens only for a new slip whose staff user differs from the signed-in
       ' user. No request is added when the slip ID is not positive or the staff user is empty.
-      If IsNewObjectFlag AndAlso Not Utilities.StringsEqual(currentUserId, Global.TIMSS.Global.App.Context.UserId, True) Then
-        reqUpdateStaffUserId = GetStaffUserIdUpdateRequest(TimeSlipId, currentUserId)
+      If IsNewObjectFlag AndAlso Not Utilities.StringsEqual(_savedStaffUserId, Global.TIMSS.Global.App.Context.UserId, True) Then
+        reqUpdateStaffUserId = GetStaffUserIdUpdateRequest(TimeSlipId, _savedStaffUserId)
 
         If Not reqUpdateStaffUserId Is Nothing Then
           oRequests.Add(reqUpdateStaffUserId)
@@ -681,37 +681,37 @@ Namespace UserDefinedInfo
     End Sub
 
     Private Sub CalculateReportedHours()
-      Dim dblReportHours As Decimal = 0.0
+      Dim decReportHours As Decimal = 0.0
 
-      dblReportHours = CDec(_reportHours)
+      decReportHours = CDec(_reportHours)
       ' Only "25", "50" and "75" add a fraction. Any other string, including "00" or Nothing,
       ' gives whole hours. For example, 3 hours with "50" gives 3.5.
       Select Case _reportMinutes
         Case "25"
-          dblReportHours += 0.25
+          decReportHours += 0.25
         Case "50"
-          dblReportHours += 0.5
+          decReportHours += 0.5
         Case "75"
-          dblReportHours += 0.75
+          decReportHours += 0.75
       End Select
 
-      ReportedHours = dblReportHours
+      ReportedHours = decReportHours
     End Sub
 
     Private Sub CalculateBillableHours()
-      Dim dblBillHours As Decimal = 0.0
+      Dim decBillHours As Decimal = 0.0
 
-      dblBillHours = CDec(_billHours)
+      decBillHours = CDec(_billHours)
       Select Case _billMinutes
         Case "25"
-          dblBillHours += 0.25
+          decBillHours += 0.25
         Case "50"
-          dblBillHours += 0.5
+          decBillHours += 0.5
         Case "75"
-          dblBillHours += 0.75
+          decBillHours += 0.75
       End Select
 
-      BillableHours = dblBillHours
+      BillableHours = decBillHours
     End Sub
 
     Private Sub ValidateTime()
@@ -773,8 +773,8 @@ Namespace UserDefinedInfo
           .ProjectOwner = ProjectOwner
           .ReportedHours = ReportedHours
           ' The staff user captured by the last GetCommands takes precedence over the current one.
-          If Not String.IsNullOrWhiteSpace(currentUserId) Then
-            .StaffUserId = currentUserId
+          If Not String.IsNullOrWhiteSpace(_savedStaffUserId) Then
+            .StaffUserId = _savedStaffUserId
           Else
             .StaffUserId = StaffUserId
           End If

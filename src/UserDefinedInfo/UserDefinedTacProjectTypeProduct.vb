@@ -91,14 +91,14 @@ Namespace UserDefinedInfo
 
             ' The parent must be a UserDefinedTacProjectType. Any other type fails this conversion
             ' at run time.
-            Dim oProjectTypes As UserDefinedTacProjectType = ParentObject
+            Dim oProjectType As UserDefinedTacProjectType = ParentObject
 
             ' A missing or empty product list means there can be no duplicate.
-            If oProjectTypes.UserDefinedTacProjectTypeProducts IsNot Nothing AndAlso oProjectTypes.UserDefinedTacProjectTypeProducts.Count > 0 Then
+            If oProjectType.UserDefinedTacProjectTypeProducts IsNot Nothing AndAlso oProjectType.UserDefinedTacProjectTypeProducts.Count > 0 Then
 
                 ' The master customer id is compared with StringsEqual and the sub-customer id by
                 ' value. One matching row is enough.
-                blnExist = (From oUserDefinedTacProjectTypeProduct As UserDefinedTacProjectTypeProduct In oProjectTypes.UserDefinedTacProjectTypeProducts
+                blnExist = (From oUserDefinedTacProjectTypeProduct As UserDefinedTacProjectTypeProduct In oProjectType.UserDefinedTacProjectTypeProducts
                               Where Utilities.StringsEqual(oUserDefinedTacProjectTypeProduct.SubgroupMasterCustomerId, masterCustomerId) AndAlso oUserDefinedTacProjectTypeProduct.SubgroupSubcustomerId = subCustomerId
                               Select oUserDefinedTacProjectTypeProduct).Any
 

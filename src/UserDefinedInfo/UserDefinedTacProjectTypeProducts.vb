@@ -37,8 +37,8 @@ Namespace UserDefinedInfo
         Protected Overrides Sub InitializeSchema()
             MyBase.InitializeSchema()
 
-            Dim lpa As New ListPropertyInfo
-            With lpa
+            Dim oProjectProductPropertyInfo As New ListPropertyInfo
+            With oProjectProductPropertyInfo
                 .Name = "ProjectProductInfo"
                 .Type = GetType(TIMSS.API.ProductInfo.IProduct)
                 .PropertyType = PropertyTypeEnum.ListOfIBusinessObject
@@ -55,10 +55,10 @@ Namespace UserDefinedInfo
                 .Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne
                 .AccessModifier = AccessModifiers.ReadWrite
             End With
-            Schema.Add(lpa)
+            Schema.Add(oProjectProductPropertyInfo)
 
-            Dim lp As New ListPropertyInfo
-            With lp
+            Dim oSubgroupCustomerPropertyInfo As New ListPropertyInfo
+            With oSubgroupCustomerPropertyInfo
                 .Name = "SubgroupCustomerInfo"
                 .Type = GetType(TIMSS.API.CustomerInfo.ICustomer)
                 .PropertyType = PropertyTypeEnum.ListOfIBusinessObject
@@ -75,7 +75,7 @@ Namespace UserDefinedInfo
                 .Relationship.RelationshipType = RelationshipTypeEnum.ManyToOne
                 .AccessModifier = AccessModifiers.ReadWrite
             End With
-            Schema.Add(lp)
+            Schema.Add(oSubgroupCustomerPropertyInfo)
 
         End Sub
 

@@ -251,7 +251,7 @@ Namespace UserDefinedInfo
                                                 ByVal dtNewProjectStartDate As Date, ByVal dtNewProjectEndDate As Date) As User.UserDefinedInfo.IUserDefinedTacProject
 
             Dim oTargetProject As User.UserDefinedInfo.IUserDefinedTacProject = Nothing
-            Dim oSourceProject_local As UserDefinedTacProject = Nothing
+            Dim oSourceTacProject As UserDefinedTacProject = Nothing
 
             ' This goes through the AddNew override, so the new row is already attached to the
             ' DataSet before its fields are filled.
@@ -282,11 +282,11 @@ Namespace UserDefinedInfo
 
                     ' MainCustomerInfo lives on the concrete project type, so the source must be a
                     ' UserDefinedTacProject for this cast to succeed.
-                    oSourceProject_local = CType(oSourceProject, UserDefinedTacProject)
-                    If Not oSourceProject_local.MainCustomerInfo Is Nothing Then
-                        If Not oSourceProject_local.MainCustomerInfo.Demographics Is Nothing Then
-                            If oSourceProject_local.MainCustomerInfo.Demographics.Count > 0 Then
-                                Dim pmsCusDemo As ICustomerDemographic = Nothing
+                    oSourceTacProject = CType(oSourceProject, UserDefinedTacProject)
+                    If Not oSourceTacProject.MainCustomerInfo Is Nothing Then
+                        If Not oSourceTacProject.MainCustomerInfo.Demographics Is Nothing Then
+                            If oSourceTacProject.MainCustomerInfo.Demographics.Count > 0 Then
+                                Dim oCustomerDemographic As ICustomerDemographic = Nothing
 
                                 ' This picks the first demographic whose code and subcode are both
                                 ' RMA, compared without regard to case. It must also be active on
@@ -295,7 +295,7 @@ Namespace UserDefinedInfo
                                 ' example, UserD1 of yesterday with UserD2 unset matches, while
                                 ' UserD2 of yesterday does not. If several match, collection order
                                 ' decides which one wins.
-                                pmsCusDemo = ((From cusDemo As Object In oSourceProject_local.MainCustomerInfo.Demographics
+                                oCustomerDemographic = ((From cusDemo As Object In oSourceTacProject.MainCustomerInfo.Demographics
                                               Select cusDemo = DirectCast(cusDemo, ICustomerDemographic)
                                              Where Utilities.StringsEqual(cusDemo.DemographicCodeString, "RMA", True) AndAlso
                                              Utilities.StringsEqual(cusDemo.DemographicSubcodeString, "RMA", True) AndAlso
@@ -306,8 +306,8 @@ Namespace UserDefinedInfo
                                 ' When no active RMA demographic exists, the value is 0. When the
                                 ' main customer is missing or has no demographics at all, RMAHours
                                 ' is never assigned and keeps whatever AddNew gave it.
-                                If Not pmsCusDemo Is Nothing Then
-                                    .RMAHours = pmsCusDemo.UserN1
+                                If Not oCustomerDemographic Is Nothing Then
+                                    .RMAHours = oCustomerDemographic.UserN1
                                 Else
                                     .RMAHours = 0
                                 End If
@@ -442,21 +442,21 @@ Namespace UserDefinedInfo
 
                             If Not rateCode.UserDefinedTacProjectPricingList Is Nothing AndAlso Not projRateCode.UserDefinedTacProjectPricingList Is Nothing Then
                                 If projRateCode.UserDefinedTacProjectPricingList.Count > 0 Then
-                                    For Each projPricingList As User.UserDefinedInfo.UserDefinedTacProjectPricing In projRateCode.UserDefinedTacProjectPricingList
+                                    For Each projPricing As User.UserDefinedInfo.UserDefinedTacProjectPricing In projRateCode.UserDefinedTacProjectPricingList
                                         pricing = CType(rateCode.UserDefinedTacProjectPricingList.AddNew(), User.UserDefinedInfo.UserDefinedTacProjectPricing)
                                         If Not pricing Is Nothing Then
                                             With pricing
                                                 .ProjectId = oTargetProject.ProjectId
-                                                .ProductId = projPricingList.ProductId
-                                                .RateStructure = projPricingList.RateStructure
-                                                .RateCode = projPricingList.RateCode
-                                                .CurrencyCodeString = projPricingList.CurrencyCodeString
+                                                .ProductId = projPricing.ProductId
+                                                .RateStructure = projPricing.RateStructure
+                                                .RateCode = projPricing.RateCode
+                                                .CurrencyCodeString = projPricing.CurrencyCodeString
                                                 ' Price dates and amounts are copied as they are, so
                                                 ' a price window may lie outside the new project's
                                                 ' start and end dates.
-                                                .PriceBeginDate = projPricingList.PriceBeginDate
-                                                .PriceEndDate = projPricingList.PriceEndDate
-                                                .Price = projPricingList.Price
+                                                .PriceBeginDate = projPricing.PriceBeginDate
+                                                .PriceEndDate = projPricing.PriceEndDate
+                                                .Price = projPricing.Price
                                             End With
                                         End If
                                     Next
