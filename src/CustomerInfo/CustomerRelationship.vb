@@ -50,7 +50,7 @@ Namespace CustomerInfo
 
             ' Only a newly created EMPLOYMENT/EMPLOYEE relationship triggers opt-ins
             ' (case-insensitive). Saving an existing relationship again never does.
-            If Me.IsNewObjectFlag AndAlso TIMSS.Common.Utilities.StringsEqual(Me.RelationshipTypeString, "EMPLOYMENT", True) AndAlso TIMSS.Common.Utilities.StringsEqual(Me.RelationshipCodeString, "EMPLOYEE", True) Then
+            If Me.IsNewObjectFlag AndAlso TIMSS.Common.Utilities.StringsEqual(Me.RelationshipTypeString, OBNORACommon.RelationshipType_EMPLOYMENT, True) AndAlso TIMSS.Common.Utilities.StringsEqual(Me.RelationshipCodeString, OBNORACommon.RelationshipCode_Employee, True) Then
                 Dim oInterestCodeList As List(Of IApplicationSubcode) = GetOptInCodes()
                 If oInterestCodeList IsNot Nothing AndAlso oInterestCodeList.Count > 0 Then
                     Dim oOptIns As ICustomerOptIns = Me.Customer.CustomerOptIns
@@ -77,7 +77,7 @@ Namespace CustomerInfo
 
             ' Unlike the opt-in block, this runs for existing relationships as well as new ones.
             ' It applies only to record type "I" with an EMPLOYMENT or Contact relationship.
-            If TIMSS.Common.Utilities.StringsEqual(Me.CustomerRecordType, "I") AndAlso (TIMSS.Common.Utilities.StringsEqual(Me.RelationshipTypeString, "EMPLOYMENT", True) OrElse TIMSS.Common.Utilities.StringsEqual(Me.RelationshipTypeString, "Contact", True)) Then
+            If TIMSS.Common.Utilities.StringsEqual(Me.CustomerRecordType, "I") AndAlso (TIMSS.Common.Utilities.StringsEqual(Me.RelationshipTypeString, OBNORACommon.RelationshipType_EMPLOYMENT, True) OrElse TIMSS.Common.Utilities.StringsEqual(Me.RelationshipTypeString, OBNORACommon.RelationshipType_Contact, True)) Then
                 UpdateEmployeeSolicitation(requests)
             End If
 
@@ -154,10 +154,10 @@ Namespace CustomerInfo
             Dim boolAllowEmployeeSolicitation As Boolean = True
             Dim boolUpdateEmployeeSolicitationOnly As Boolean = False
 
-            If IsRelationExistsWithCustomer(oCustomer, oRelatedCustomer, "EMPLOYMENT", "Employee", "EMPLOYER") = False Then
+            If IsRelationExistsWithCustomer(oCustomer, oRelatedCustomer, OBNORACommon.RelationshipType_EMPLOYMENT, OBNORACommon.RelationshipCode_Employee, OBNORACommon.ReciprocalCode_EMPLOYER) = False Then
                 boolAllowEmployeeSolicitation = True
             Else
-                If IsRelationExistsWithCustomer(oCustomer, oRelatedCustomer, "Contact", "WEB_ACCESS", "EMPLOYER") = False Then
+                If IsRelationExistsWithCustomer(oCustomer, oRelatedCustomer, OBNORACommon.RelationshipType_Contact, OBNORACommon.RelationshipCode_MBR_CONTENT_ACCESS, OBNORACommon.ReciprocalCode_EMPLOYER) = False Then
                     boolAllowEmployeeSolicitation = oRelatedCustomer.UserDefinedAllowEmployeeSolicitationFlag
                 Else
                     boolAllowEmployeeSolicitation = True
@@ -236,7 +236,7 @@ Namespace CustomerInfo
                                                                                             AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.RelationshipTypeString, strRelationshipType, True) _
                                                                                             AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.RelationshipCodeString, strRelationshipcode, True) _
                                                                                             AndAlso TIMSS.Common.Utilities.StringsEqual(oRelationship.ReciprocalCodeString, strReciprocalCode, True) _
-                                    AndAlso ((TIMSS.Common.Utilities.StringsEqual(strRelationshipType, "EMPLOYMENT")) AndAlso oRelationship.PrimaryEmployerFlag OrElse Not TIMSS.Common.Utilities.StringsEqual(strRelationshipType, "EMPLOYMENT")) _
+                                    AndAlso ((TIMSS.Common.Utilities.StringsEqual(strRelationshipType, OBNORACommon.RelationshipType_EMPLOYMENT)) AndAlso oRelationship.PrimaryEmployerFlag OrElse Not TIMSS.Common.Utilities.StringsEqual(strRelationshipType, OBNORACommon.RelationshipType_EMPLOYMENT)) _
                                                                                             AndAlso oRelationship.BeginDate <= TIMSS.Global.App.ServerDateTime().Date() _
                                                                                             AndAlso (oRelationship.EndDate <> Nothing AndAlso oRelationship.EndDate >= TIMSS.Global.App.ServerDateTime().Date OrElse oRelationship.EndDate = Nothing) _
                                                                                             Select oRelationship).Any

@@ -65,7 +65,7 @@ Namespace UserDefinedInfo
         ''' An overlap is any other record on the same parent Customer with the same PONumber, the
         ''' same PO type and date ranges that overlap. The ObjectUniqueId check keeps the record
         ''' from matching itself. Without a Customer parent, the overlap rule is asserted as False.
-        ''' An EndDate equal to the default #12:00:00 AM# counts as no end date, so only a set end
+        ''' An EndDate equal to Date.MinValue counts as no end date, so only a set end
         ''' date before BeginDate is flagged.
         ''' </summary>
         Private Sub ValidateDates()
@@ -88,7 +88,7 @@ Namespace UserDefinedInfo
 
 
             'enddate cannot occur before begin date
-            PONumberValidationIssues.Assert(Me.EndDate <> #12:00:00 AM# AndAlso Me.BeginDate > Me.EndDate, Me)
+            PONumberValidationIssues.Assert(Me.EndDate <> Date.MinValue AndAlso Me.BeginDate > Me.EndDate, Me)
 
         End Sub
 

@@ -688,14 +688,14 @@ Namespace UserDefinedInfo
             Me.ReadOnly("FixedCapFloorAmount") = False
 
             ' Billing types for which an amount must be entered.
-            Dim validFixedCapFlrAmtType() As String = {"FIXED", "HOURLYCAP", "HOURLYFLOOR", "HOURLYFIXED"}
+            Dim validFixedCapFlrAmtType() As String = {OBNORACommon.ProjectBillingType_FIXED, OBNORACommon.ProjectBillingType_HOURLYCAP, OBNORACommon.ProjectBillingType_HOURLYFLOOR, OBNORACommon.ProjectBillingType_HOURLYFIXED}
             ' The billing type is upper-cased so it matches these upper-case entries regardless of
             ' the stored case.
             If Not String.IsNullOrWhiteSpace(ProjectBillingTypeString) AndAlso StringInArr(ProjectBillingTypeString.ToUpper(), validFixedCapFlrAmtType) Then
                 Me.Required("FixedCapFloorAmount") = True
-            ElseIf StringsEqual(ProjectBillingTypeString, "HOURLY") Then
+            ElseIf StringsEqual(ProjectBillingTypeString, OBNORACommon.ProjectBillingType_HOURLY) Then
                 Me.ReadOnly("FixedCapFloorAmount") = True
-            ElseIf StringsEqual(ProjectBillingTypeString, "NOBILLING") Then
+            ElseIf StringsEqual(ProjectBillingTypeString, OBNORACommon.ProjectBillingType_NOBILLING) Then
                 ' No billing forces the amount to zero but leaves it editable and not required.
                 ' Any other or empty billing type leaves the amount neither required nor
                 ' read-only.
