@@ -108,11 +108,10 @@ Namespace CustomerInfo
                 ' An empty result is not kept, so a customer with no recent slips rebuilds the
                 ' list on every read.
                 If _timeSlipsForDetailPage Is Nothing OrElse _timeSlipsForDetailPage.Count = 0 Then
-                    _timeSlipsForDetailPage = (From timeSlip In UserDefinedTacProjectTimeSlips
-                                               Let timeSlipD = DirectCast(timeSlip, UserDefinedTacProjectTimeSlip)
-                                               Where timeSlipD.TimeSlipDate > _dateOneYearBack
-                                               Order By timeSlipD.TimeSlipDate Descending
-                                               Select timeSlipD).ToList()
+                    _timeSlipsForDetailPage = (From timeSlip As UserDefinedTacProjectTimeSlip In UserDefinedTacProjectTimeSlips
+                                               Where timeSlip.TimeSlipDate > _dateOneYearBack
+                                               Order By timeSlip.TimeSlipDate Descending
+                                               Select timeSlip).ToList()
                 End If
 
                 Return _timeSlipsForDetailPage

@@ -59,10 +59,10 @@ Namespace CustomerInfo
                     For Each Subcode As IApplicationSubcode In oInterestCodeList
                         ' An existing opt-in matches on short name and short subname,
                         ' case-insensitively. Only the first match is used.
-                        Dim oOptIn As ICustomerOptIn = (From item As Object In oOptIns _
-                               Where TIMSS.Common.Utilities.StringsEqual(CType(item, ICustomerOptIn).OptionShortNameString, Subcode.Code, True) _
-                                  AndAlso TIMSS.Common.Utilities.StringsEqual(CType(item, ICustomerOptIn).OptionShortSubNameString, Subcode.Subcode, True) _
-                               Select CType(item, ICustomerOptIn)).FirstOrDefault()
+                        Dim oOptIn As ICustomerOptIn = (From item As ICustomerOptIn In oOptIns _
+                               Where TIMSS.Common.Utilities.StringsEqual(item.OptionShortNameString, Subcode.Code, True) _
+                                  AndAlso TIMSS.Common.Utilities.StringsEqual(item.OptionShortSubNameString, Subcode.Subcode, True) _
+                               Select item).FirstOrDefault()
                         ' A missing opt-in is inserted as opted in, and an opted-out one is
                         ' switched back on. One that is already opted in gets no request, so
                         ' repeated saves create no duplicates.
@@ -131,9 +131,9 @@ Namespace CustomerInfo
             Dim oSubcodes As IApplicationSubcodes
             For Each oApplicationCode As IApplicationCode In oApplicationCodes
                 oSubcodes = TIMSS.API.CachedApplicationData.ApplicationDataCache.ApplicationSubCodes("CUS", "OPT_IN_INTEREST_AREA", oApplicationCode.Code)
-                lstOptInSubCodes = (From item As Object In oSubcodes _
-                         Where CStr(CType(item, IApplicationSubcode).Option2).Split(","c).Contains("OBNORA") _
-                         Select CType(item, IApplicationSubcode)).ToList
+                lstOptInSubCodes = (From item As IApplicationSubcode In oSubcodes _
+                         Where item.Option2.Split(","c).Contains("OBNORA") _
+                         Select item).ToList
                 If lstOptInSubCodes IsNot Nothing AndAlso lstOptInSubCodes.Count > 0 Then
                     lstOptInCodes.AddRange(lstOptInSubCodes)
                 End If

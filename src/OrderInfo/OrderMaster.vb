@@ -348,40 +348,36 @@ Namespace OrderInfo
             If (Me.Details IsNot Nothing) AndAlso (Me.Details.Count > 0) AndAlso (Me.Details(0).Product IsNot Nothing) AndAlso
                 (Not String.IsNullOrEmpty(Me.Details(0).Product.ProductClassCodeString)) Then
                 oQuery = New SelectRequest("oSelectRequest")
-                Dim oSelectRequest As SelectRequest = oQuery
-                oSelectRequest.MaxRows = 1
-                oSelectRequest.Tables.Add("USR_PURCHASE_ORDER_NO", "USR_PURCHASE_ORDER_NO")
-                oSelectRequest.Tables.Add("APP_CODE", "APP_CODE")
+                oQuery.MaxRows = 1
+                oQuery.Tables.Add("USR_PURCHASE_ORDER_NO", "USR_PURCHASE_ORDER_NO")
+                oQuery.Tables.Add("APP_CODE", "APP_CODE")
 
-                oSelectRequest.TableJoins.Add("USR_PURCHASE_ORDER_NO_APP_CODE", "USR_PURCHASE_ORDER_NO", "APP_CODE")
-                oSelectRequest.TableJoins("USR_PURCHASE_ORDER_NO_APP_CODE").ColumnJoins.Add("PO_TYPE", "OPTION_3")
+                oQuery.TableJoins.Add("USR_PURCHASE_ORDER_NO_APP_CODE", "USR_PURCHASE_ORDER_NO", "APP_CODE")
+                oQuery.TableJoins("USR_PURCHASE_ORDER_NO_APP_CODE").ColumnJoins.Add("PO_TYPE", "OPTION_3")
 
-                oSelectRequest.Tables("USR_PURCHASE_ORDER_NO").ResultColumns.Add("BEGIN_DATE")
+                oQuery.Tables("USR_PURCHASE_ORDER_NO").ResultColumns.Add("BEGIN_DATE")
 
-                oSelectRequest.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "MASTER_CUSTOMER_ID", "MASTER_CUSTOMER_ID", Me.BillMasterCustomerId)
-                oSelectRequest.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "SUB_CUSTOMER_ID", "SUB_CUSTOMER_ID", Me.BillSubCustomerId)
-                oSelectRequest.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "PO_NUMBER", "PO_NUMBER", poNumber)
+                oQuery.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "MASTER_CUSTOMER_ID", "MASTER_CUSTOMER_ID", Me.BillMasterCustomerId)
+                oQuery.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "SUB_CUSTOMER_ID", "SUB_CUSTOMER_ID", Me.BillSubCustomerId)
+                oQuery.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "PO_NUMBER", "PO_NUMBER", poNumber)
 
-                oSelectRequest.QueryParameters.Add("APP_CODE", "SUBSYSTEM", "SUBSYSTEM", Me.Details(0).Subsystem)
-                oSelectRequest.QueryParameters.Add("APP_CODE", "TYPE", "TYPE", "PRODUCT_CLASS")
-                oSelectRequest.QueryParameters.Add("APP_CODE", "CODE", "CODE", Me.Details(0).Product.ProductClassCodeString)
+                oQuery.QueryParameters.Add("APP_CODE", "SUBSYSTEM", "SUBSYSTEM", Me.Details(0).Subsystem)
+                oQuery.QueryParameters.Add("APP_CODE", "TYPE", "TYPE", "PRODUCT_CLASS")
+                oQuery.QueryParameters.Add("APP_CODE", "CODE", "CODE", Me.Details(0).Product.ProductClassCodeString)
 
-                oSelectRequest.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "CURRENT_FLAG", "CURRENT_FLAG", "Y")
+                oQuery.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "CURRENT_FLAG", "CURRENT_FLAG", "Y")
 
-                oSelectRequest.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "BEGIN_DATE", "BEGIN_DATE", TIMSS.Global.ServerDateTime.Date, ParameterDirection.Input, QueryOperatorType.GreaterThan)
+                oQuery.QueryParameters.Add("USR_PURCHASE_ORDER_NO", "BEGIN_DATE", "BEGIN_DATE", TIMSS.Global.ServerDateTime.Date, ParameterDirection.Input, QueryOperatorType.GreaterThan)
                 ' Groups the last two parameters so that CURRENT_FLAG = 'Y' Or BEGIN_DATE > today
                 ' is evaluated as one condition.
-                CType(oSelectRequest.QueryParameters("CURRENT_FLAG"), ParameterItem).ParentheseOpen = True
-                CType(oSelectRequest.QueryParameters("BEGIN_DATE"), ParameterItem).ConjunctionType = ConjunctionType.Or
-                CType(oSelectRequest.QueryParameters("BEGIN_DATE"), ParameterItem).ParentheseClose = True
+                oQuery.QueryParameters("CURRENT_FLAG").ParentheseOpen = True
+                oQuery.QueryParameters("BEGIN_DATE").ConjunctionType = ConjunctionType.Or
+                oQuery.QueryParameters("BEGIN_DATE").ParentheseClose = True
 
 
                 ' With MaxRows = 1, this ordering decides which begin date is returned when
                 ' several rows match.
-                oSelectRequest.OrderByColumns.Add("USR_PURCHASE_ORDER_NO", "BEGIN_DATE", True)
-
-                ' Only clears the alias; oQuery still holds the built request.
-                oSelectRequest = Nothing
+                oQuery.OrderByColumns.Add("USR_PURCHASE_ORDER_NO", "BEGIN_DATE", True)
 
                 oQueryResult = TIMSS.Global.App.Execute(oQuery)
 

@@ -119,9 +119,8 @@ Public Class OBNORACommon
     End Function
 
     Public Shared Function GetActivityCodeCount(ByVal ServiceCode As String) As Integer
-        Dim oCodeList As API.Core.ICodeList = New API.Core.CodeList
+        Dim oCodeList As API.Core.ICodeList = GetActivityCodes(ServiceCode)
         Dim iReturnCount As Integer = 0
-        oCodeList = GetActivityCodes(ServiceCode)
         ' GetActivityCodes always returns a list, so a service code with no active activities
         ' gives 0.
         If oCodeList IsNot Nothing Then
@@ -355,7 +354,7 @@ Public Class OBNORACommon
     Public Shared Function GetProjectTypeCode(UserId As String) As API.Core.ICodeList
         Dim oSB As New StringBuilder()
         Dim ds As DataSet
-        Dim DR As DataAccess.SimpleRequest = Nothing
+        Dim oRequest As DataAccess.SimpleRequest = Nothing
         ' Each call fills a list of its own. Lists returned by earlier calls are not changed by
         ' later ones.
         Dim oProjectTypeList As API.Core.ICodeList = New API.Core.CodeList()
@@ -368,9 +367,9 @@ Public Class OBNORACommon
         oSB.Append(" AND NOT EXISTS (SELECT 1 FROM APP_CODE WITH (NOLOCK) WHERE TYPE='PROJECT_STATUS' AND SUBSYSTEM='USR' AND ACTIVE_FLAG = 'Y'  AND OPTION_3 = 'Y' AND CODE = UTPTS.PROJECT_STATUS ) ")
         oSB.Append(" ORDER BY PROJECT_TYPE ASC ")
 
-        DR = New DataAccess.SimpleRequest("ProjectTypes", oSB.ToString(), Nothing)
+        oRequest = New DataAccess.SimpleRequest("ProjectTypes", oSB.ToString(), Nothing)
 
-        ds = App.GetData(DR).Unpack()
+        ds = App.GetData(oRequest).Unpack()
 
         ' Rows are read by position. The query returns the single PROJECT_TYPE column, already
         ' sorted and distinct.

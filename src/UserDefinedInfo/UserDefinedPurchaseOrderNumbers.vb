@@ -40,12 +40,12 @@ Namespace UserDefinedInfo
 
 			Dim spi As TIMSS.API.Core.StringValuePropertyInfo
 
-			If CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("PONumber") IsNot Nothing AndAlso TypeOf CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("PONumber") Is TIMSS.API.Core.StringValuePropertyInfo Then
-				spi = CType(CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("PONumber"), TIMSS.API.Core.StringValuePropertyInfo)
+			If MyBase.Schema.Item("PONumber") IsNot Nothing AndAlso TypeOf MyBase.Schema.Item("PONumber") Is TIMSS.API.Core.StringValuePropertyInfo Then
+				spi = CType(MyBase.Schema.Item("PONumber"), TIMSS.API.Core.StringValuePropertyInfo)
 				spi.MaxLength = 30
 			End If
-			If CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("Comments") IsNot Nothing AndAlso TypeOf CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("Comments") Is TIMSS.API.Core.StringValuePropertyInfo Then
-				spi = CType(CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("Comments"), TIMSS.API.Core.StringValuePropertyInfo)
+			If MyBase.Schema.Item("Comments") IsNot Nothing AndAlso TypeOf MyBase.Schema.Item("Comments") Is TIMSS.API.Core.StringValuePropertyInfo Then
+				spi = CType(MyBase.Schema.Item("Comments"), TIMSS.API.Core.StringValuePropertyInfo)
 				spi.MaxLength = 255
 			End If
 		End Sub

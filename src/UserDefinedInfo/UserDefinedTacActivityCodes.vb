@@ -35,12 +35,12 @@ Namespace UserDefinedInfo
 		Protected Overrides Sub InitializeSchema()
 			MyBase.InitializeSchema()
 
-			If CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("ActivityCode") IsNot Nothing AndAlso TypeOf (CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("ActivityCode")) Is TIMSS.API.Core.StringValuePropertyInfo Then
+			If MyBase.Schema.Item("ActivityCode") IsNot Nothing AndAlso TypeOf (MyBase.Schema.Item("ActivityCode")) Is TIMSS.API.Core.StringValuePropertyInfo Then
 				' ActivityCode is writable only while the record is being inserted and becomes
 				' read-only on update, so it can be set only at creation. This applies only when
 				' ActivityCode exists as a string property.
-				CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("ActivityCode").IsReadOnly.OnInsert = False
-				CType(MyBase.Schema, TIMSS.API.Core.IPropertyInfoList).Item("ActivityCode").IsReadOnly.OnUpdate = True
+				MyBase.Schema.Item("ActivityCode").IsReadOnly.OnInsert = False
+				MyBase.Schema.Item("ActivityCode").IsReadOnly.OnUpdate = True
 			End If
 		End Sub
 

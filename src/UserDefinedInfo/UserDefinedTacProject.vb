@@ -525,10 +525,8 @@ Namespace UserDefinedInfo
             Dim oUserDefinedTacProjectService As User.UserDefinedInfo.UserDefinedTacProjectService = Nothing
 
             ' Returns the first service with this code, or Nothing when the project has none.
-            oUserDefinedTacProjectService = Enumerable.Cast(Of Object)(Me.UserDefinedTacProjectServices). _
-                                            Select(Function(oProjectService As Object) CType(oProjectService, User.UserDefinedInfo.UserDefinedTacProjectService)). _
+            oUserDefinedTacProjectService = Enumerable.Cast(Of User.UserDefinedInfo.UserDefinedTacProjectService)(Me.UserDefinedTacProjectServices). _
                                             Where(Function(oProjectService As User.UserDefinedInfo.UserDefinedTacProjectService) StringsEqual(oProjectService.ServiceCode, serviceCode)). _
-                                            Select(Function(oProjectService As User.UserDefinedInfo.UserDefinedTacProjectService) oProjectService). _
                                             FirstOrDefault()
             Return oUserDefinedTacProjectService
         End Function
@@ -539,10 +537,8 @@ Namespace UserDefinedInfo
         Private Function IsActivityExists(ByVal serviceCode As User.UserDefinedInfo.UserDefinedTacProjectService, ByVal activityCode As String) As Boolean
             Dim bIsActivityExists As Boolean = False
 
-            bIsActivityExists = Enumerable.Cast(Of Object)(serviceCode.UserDefinedTacProjectActivities). _
-                                Select(Function(oActivity As Object) CType(oActivity, User.UserDefinedInfo.UserDefinedTacProjectActivity)). _
+            bIsActivityExists = Enumerable.Cast(Of User.UserDefinedInfo.UserDefinedTacProjectActivity)(serviceCode.UserDefinedTacProjectActivities). _
                                 Where(Function(oActivity As User.UserDefinedInfo.UserDefinedTacProjectActivity) StringsEqual(oActivity.ActivityCode, activityCode)). _
-                                Select(Function(oActivity As User.UserDefinedInfo.UserDefinedTacProjectActivity) oActivity). _
                                 Any()
 
             Return bIsActivityExists
@@ -555,10 +551,8 @@ Namespace UserDefinedInfo
             Dim oUserDefinedTacProjectRateCode As User.UserDefinedInfo.UserDefinedTacProjectRateCode = Nothing
 
             ' All three keys must match. Returns Nothing when no project rate code matches.
-            oUserDefinedTacProjectRateCode = Enumerable.Cast(Of Object)(Me.UserDefinedTacProjectRateCodes). _
-                                             Select(Function(oRateCode As Object) CType(oRateCode, User.UserDefinedInfo.UserDefinedTacProjectRateCode)). _
+            oUserDefinedTacProjectRateCode = Enumerable.Cast(Of User.UserDefinedInfo.UserDefinedTacProjectRateCode)(Me.UserDefinedTacProjectRateCodes). _
                                              Where(Function(oRateCode As User.UserDefinedInfo.UserDefinedTacProjectRateCode) oRateCode.ProductId = productId AndAlso StringsEqual(oRateCode.RateStructure, rateStructure) AndAlso StringsEqual(oRateCode.RateCode, rateCode)). _
-                                             Select(Function(oRateCode As User.UserDefinedInfo.UserDefinedTacProjectRateCode) oRateCode). _
                                              FirstOrDefault()
 
             Return oUserDefinedTacProjectRateCode
@@ -570,10 +564,8 @@ Namespace UserDefinedInfo
         Private Function IsPricingExists(ByVal projectRateCode As User.UserDefinedInfo.UserDefinedTacProjectRateCode, ByVal currencyCode As String, ByVal priceBeginDate As Date) As Boolean
             Dim bIsPricingExists As Boolean = False
 
-            bIsPricingExists = Enumerable.Cast(Of Object)(projectRateCode.UserDefinedTacProjectPricingList). _
-                               Select(Function(oProjectPricing As Object) CType(oProjectPricing, User.UserDefinedInfo.UserDefinedTacProjectPricing)). _
+            bIsPricingExists = Enumerable.Cast(Of User.UserDefinedInfo.UserDefinedTacProjectPricing)(projectRateCode.UserDefinedTacProjectPricingList). _
                                Where(Function(oProjectPricing As User.UserDefinedInfo.UserDefinedTacProjectPricing) StringsEqual(oProjectPricing.CurrencyCodeString, currencyCode) AndAlso oProjectPricing.PriceBeginDate = priceBeginDate). _
-                               Select(Function(oProjectPricing As User.UserDefinedInfo.UserDefinedTacProjectPricing) oProjectPricing). _
                                Any()
 
             Return bIsPricingExists
@@ -746,10 +738,8 @@ Namespace UserDefinedInfo
             ' With no main customer or no demographics, RMAHours is left as it was rather than
             ' reset.
             If Not MainCustomerInfo Is Nothing AndAlso Not MainCustomerInfo.Demographics Is Nothing AndAlso MainCustomerInfo.Demographics.Count > 0 Then
-                oCustomerDemographic = Enumerable.Cast(Of Object)(MainCustomerInfo.Demographics). _
-                                       Select(Function(cusDemo As Object) CType(cusDemo, ICustomerDemographic)). _
+                oCustomerDemographic = Enumerable.Cast(Of ICustomerDemographic)(MainCustomerInfo.Demographics). _
                                        Where(Function(cusDemo As ICustomerDemographic) StringsEqual(cusDemo.DemographicCodeString, "RMA", True) AndAlso StringsEqual(cusDemo.DemographicSubcodeString, "RMA", True) AndAlso cusDemo.UserD1 <= ServerDateTime.Date AndAlso (cusDemo.UserD2 = Nothing OrElse cusDemo.UserD2 >= ServerDateTime.Date)). _
-                                       Select(Function(cusDemo As ICustomerDemographic) cusDemo). _
                                        FirstOrDefault()
                 If oCustomerDemographic IsNot Nothing Then
                     Me.RMAHours = oCustomerDemographic.UserN1

@@ -114,8 +114,7 @@ Namespace UserDefinedInfo
         End Function
         'MSC-713
         Private Sub ValidateDates()
-            Dim oUniqueKeyList As New ArrayList
-            oUniqueKeyList = GetKeyList()
+            Dim oUniqueKeyList As ArrayList = GetKeyList()
             ' Sorting is done in place, newest begin date first, so the row at index + 1 is the
             ' next older period.
             Me.Sort("PriceBeginDate", ListSortDirection.Descending)
@@ -174,15 +173,13 @@ Namespace UserDefinedInfo
             If CurrentIndex <> Me.Count - 1 Then
                 oNextPrice = Me.Item(CurrentIndex + 1)
 
-                'Just to program avoid null warning, validator number is greater than last index
-                Dim oNextPriceCopy As UserDefinedTacProjectPricing = oNextPrice
                 'Check for the key
                 If IsKeyMatch(oPrice, oNextPrice) Then
                     'Setting the end date for the next record
                     If CurrentIndex < oPrice.UserDefinedTacProjectRateCode.UserDefinedTacProjectPricingList.Count - 1 Then
                         'If the pricelist from db is not the last record, then do the end date update.
-                        If oNextPriceCopy.PriceBeginDate <= oPrice.PriceBeginDate.AddDays(-1) Then
-                            oNextPriceCopy.SourceRow("PRICE_END_DATE") = oPrice.PriceBeginDate.AddDays(-1)
+                        If oNextPrice.PriceBeginDate <= oPrice.PriceBeginDate.AddDays(-1) Then
+                            oNextPrice.SourceRow("PRICE_END_DATE") = oPrice.PriceBeginDate.AddDays(-1)
                         End If
                     End If
                     'Checking against the next valid record, dates are mismatching

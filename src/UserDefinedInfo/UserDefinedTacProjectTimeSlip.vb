@@ -963,7 +963,6 @@ Namespace UserDefinedInfo
     End Function
     Private Function GetActivityInfo(ByVal oServiceInfo As UserDefinedTacProjectService, ByVal strActivityCode As String) As UserDefinedTacProjectActivity
       Dim oActivityInfo As UserDefinedTacProjectActivity = Nothing
-      Dim blnIsValid As Boolean = False
 
       If Not oServiceInfo Is Nothing AndAlso Not String.IsNullOrEmpty(strActivityCode) Then
         Dim activityResult As IEnumerable(Of UserDefinedTacProjectActivity) = (

@@ -295,12 +295,11 @@ Namespace UserDefinedInfo
                                 ' example, UserD1 of yesterday with UserD2 unset matches, while
                                 ' UserD2 of yesterday does not. If several match, collection order
                                 ' decides which one wins.
-                                oCustomerDemographic = ((From cusDemo As Object In oSourceTacProject.MainCustomerInfo.Demographics
-                                              Select cusDemo = DirectCast(cusDemo, ICustomerDemographic)
+                                oCustomerDemographic = ((From cusDemo As ICustomerDemographic In oSourceTacProject.MainCustomerInfo.Demographics
                                              Where Utilities.StringsEqual(cusDemo.DemographicCodeString, "RMA", True) AndAlso
                                              Utilities.StringsEqual(cusDemo.DemographicSubcodeString, "RMA", True) AndAlso
                                              cusDemo.UserD1 <= ServerDateTime.Date AndAlso (cusDemo.UserD2 = Date.MinValue OrElse _
-                                             cusDemo.UserD2 >= ServerDateTime.Date) Select (cusDemo))).FirstOrDefault
+                                             cusDemo.UserD2 >= ServerDateTime.Date) Select cusDemo)).FirstOrDefault
 
                                 ' UserN1 of the matching demographic becomes the copy's RMA hours.
                                 ' When no active RMA demographic exists, the value is 0. When the

@@ -114,10 +114,6 @@ Namespace TIMSS.API.Core
         Public ReadOnly Property Relationship As New RelationshipInfo()
     End Class
 
-    Public Interface IPropertyInfoList
-        Default ReadOnly Property Item(name As String) As PropertyInfo
-    End Interface
-
     Public Interface ISchema
         Default ReadOnly Property Item(name As String) As PropertyInfo
         Sub Add(info As PropertyInfo)
@@ -127,10 +123,10 @@ Namespace TIMSS.API.Core
     ''' <summary>Property infos by name, matched case-insensitively.</summary>
     <Serializable()>
     Public Class Schema
-        Implements ISchema, IPropertyInfoList
+        Implements ISchema
         Private ReadOnly _items As New Dictionary(Of String, PropertyInfo)(StringComparer.OrdinalIgnoreCase)
 
-        Default Public ReadOnly Property Item(name As String) As PropertyInfo Implements ISchema.Item, IPropertyInfoList.Item
+        Default Public ReadOnly Property Item(name As String) As PropertyInfo Implements ISchema.Item
             Get
                 Dim info As PropertyInfo = Nothing
                 _items.TryGetValue(If(name, ""), info)
