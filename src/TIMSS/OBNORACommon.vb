@@ -28,7 +28,7 @@ Public Class OBNORACommon
     Private Shared oProjectTypeList As API.Core.ICodeList = Nothing
 
     Private Shared strProjectStatus As String = String.Empty
-    Private Shared strDefaultTimeSlipStatuForReview As String = String.Empty
+    Private Shared strDefaultTimeSlipStatusForReview As String = String.Empty
 
     Public Shared Function GetAppParameterValue(ByVal SubSystem As String, ByVal AppParameter As String) As String
 
@@ -333,7 +333,7 @@ Public Class OBNORACommon
 
         ' This follows the same caching rule as the excluded project statuses, but keys on
         ' Option2. A blank or whitespace value also forces a rebuild.
-        If String.IsNullOrWhiteSpace(strDefaultTimeSlipStatuForReview) Then
+        If String.IsNullOrWhiteSpace(strDefaultTimeSlipStatusForReview) Then
             oTimeslipStatusForReview = (From oCode As API.User.ApplicationInfo.ApplicationCode In API.CachedApplicationData.ApplicationDataCache.ApplicationCodes("USR", "TIME_SLIP_STATUS")
                                         Where oCode.ActiveFlag = True AndAlso TIMSS.Common.Utilities.StringsEqual(oCode.Option2, "Y", True)
                                         Select oCode)
@@ -344,11 +344,11 @@ Public Class OBNORACommon
             If oSB.Length > 0 Then
                 oSB.Length -= 1
             End If
-            strDefaultTimeSlipStatuForReview = oSB.ToString
+            strDefaultTimeSlipStatusForReview = oSB.ToString
 
         End If
 
-        Return strDefaultTimeSlipStatuForReview
+        Return strDefaultTimeSlipStatusForReview
     End Function
 
     Public Shared Function GetProjectTypeCode(UserId As String) As API.Core.ICodeList

@@ -63,8 +63,8 @@ Namespace UserDefinedInfo
 
         Public Overridable ReadOnly Property ActivityCodeList As ICodeList Implements IUserDefinedTacProductRateRole.ActivityCodeList
             Get
-                ' GetActivityCodes function is log hidden called
-                ' Because this property is used in Binding Control (ComboBox)
+                ' GetActivityCodes is called lazily, on the first read, because this property is
+                ' bound to a control (ComboBox).
                 If _activityCodeList Is Nothing Then
 
                     _activityCodeList = OBNORACommon.GetActivityCodes(Nothing)
